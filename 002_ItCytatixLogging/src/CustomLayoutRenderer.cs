@@ -1,0 +1,54 @@
+using System;
+using System.Text;
+using NLog;
+using NLog.LayoutRenderers;
+using NLog.Config;
+using System.Web;
+namespace It.Cytatix.Logging
+{
+	abstract class CustomLayoutRenderer : LayoutRenderer
+	{
+	
+		private int estimatedBufferSize = -1;
+
+        internal string name = "";
+        internal bool addXmlTags = false;
+        internal int  estimatedDataBufferSize = 0;
+
+        protected override int GetEstimatedBufferSize(LogEventInfo logEvent)
+        {
+            if (estimatedBufferSize == -1)
+            {
+                estimatedBufferSize = estimatedDataBufferSize + this.name.Length * 2 + 5;
+            }
+            return this.estimatedBufferSize;
+        }
+
+        protected override void Append(StringBuilder builder, LogEventInfo logEvent)
+        {
+            try
+            {
+                string key;
+                key = GetData(logEvent);
+                if (!string.IsNullOrEmpty(key))
+                {
+                    if (addXmlTags) builder.Append(string.Format("|{0}:", this.name));
+                    builder.Append(this.ApplyPadding(key));
+                }  
+            }
+            catch { }
+        }
+
+        protected virtual string GetData(LogEventInfo logEvent)
+        {
+            string retValue = "";
+            if (logEvent.Context.Contains(name))
+                retValue = logEvent.Context[name].ToString();
+            else if (System.Web.HttpContext.Current != null &&
+                    System.Web.HttpContext.Current.Session != null &&
+                    System.Web.HttpContext.Current.Session[name] != null)
+                retValue = System.Web.HttpContext.Current.Session[name].ToString();  
+            return retValue;
+        }
+	}
+}

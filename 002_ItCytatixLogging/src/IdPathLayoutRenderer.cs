@@ -1,0 +1,30 @@
+using NLog;
+using NLog.LayoutRenderers;
+using NLog.Config;
+
+
+namespace It.Cytatix.Logging
+{
+    [LayoutRenderer("idpath")]
+    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
+    class IdPathLayoutRenderer : CustomLayoutRenderer
+    {
+        public IdPathLayoutRenderer()
+        {
+            this.name = "idpath";
+            this.addXmlTags = false;
+            this.estimatedDataBufferSize = 5;
+        }
+    }
+
+
+    [LayoutRenderer("idpathxml")]
+    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
+    class IdPathXmlLayoutRenderer: IdPathLayoutRenderer
+    {
+        public IdPathXmlLayoutRenderer()
+        {
+            this.addXmlTags = true;
+        }
+    }
+}

@@ -1,0 +1,38 @@
+using NLog;
+using NLog.LayoutRenderers;
+using NLog.Config;
+using System.Web;
+
+namespace It.Cytatix.Logging
+{
+    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
+    [LayoutRenderer("ipaddress")]
+    class IpAddressLayoutRenderer : CustomLayoutRenderer
+    {
+        public IpAddressLayoutRenderer()
+        {
+            this.estimatedDataBufferSize = 12;
+            this.addXmlTags = false;
+            this.name = "ipaddress";
+        }
+
+        protected override string GetData(LogEventInfo logEvent)
+        {
+            if (HttpContext.Current != null &&
+                HttpContext.Current.Request != null &&
+                HttpContext.Current.Request.UserHostAddress != null)
+                return HttpContext.Current.Request.UserHostAddress;
+            return "";
+        }
+    }
+
+    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
+    [LayoutRenderer("ipaddressxml")]
+    class IpAddressXmlLayoutRenderer : IpAddressLayoutRenderer
+    {
+        public  IpAddressXmlLayoutRenderer()
+        {
+            this.addXmlTags = true;
+        }
+    }
+}

@@ -1,0 +1,241 @@
+using System;
+using System.Configuration;
+using System.Web;
+using System.IO;
+using NLog;
+using NLog.Targets;
+
+namespace It.Cytatix.Logging
+{
+    [Target("xmlfile")]
+    public class XmlTarget : FileTarget
+    {
+        private string _realFilePath = "";        // store the real FilePath
+        private long _estimatedFileSize = 0;       // store the estimated file dimension
+        private long _archiveAboveXmlSize = -1;
+        private string _headerParking = "";
+
+        public override void Flush(System.TimeSpan timeout)
+        {
+            base.Flush(timeout);
+        }
+
+        public void initialize()
+        {
+            this.Initialize();
+        }
+
+
+        public override void Initialize()
+        {
+            base.ArchiveAboveSize = -1;
+            base.Initialize();
+
+            var layout = new NLog.Layout(this.FileName);
+            this._realFilePath = layout.GetFormattedMessage(new LogEventInfo());       // store the real FilePath
+
+            if (System.IO.File.Exists(this._realFilePath))
+            {
+                lock (HeaderParking)
+                {
+                    HeaderParking = this.Header;
+                    this.Header = "";
+                }
+
+                FileInfo file = new FileInfo(this._realFilePath);
+                this._estimatedFileSize = file.Length;
+            }
+            else
+                // if file not exists...
+                this._estimatedFileSize = 0;
+        }
+
+
+
+        protected override byte[] GetBytesToWrite(LogEventInfo logEvent)
+        {
+            return base.GetBytesToWrite(logEvent);
+        }
+
+        public override void PopulateLayouts(NLog.LayoutCollection layouts)
+        {
+            base.PopulateLayouts(layouts);
+            return;
+        }
+
+        protected override int NeedsStackTrace()
+        {
+            return base.NeedsStackTrace();
+        }
+
+        public override NLog.ILayout CompiledLayout
+        {
+            get
+            {
+                return base.CompiledLayout;
+            }
+            set
+            {
+                base.CompiledLayout = value;
+            }
+        }
+
+        protected override byte[] TransformBytes(byte[] bytes)
+        {
+            return base.TransformBytes(bytes);
+        }
+
+        public override int GetHashCode()
+        {
+            return base.GetHashCode();
+        }
+
+        protected override void Write(LogEventInfo[] logEvents)
+        {
+            base.ArchiveAboveSize = -1;
+
+            foreach (LogEventInfo info in logEvents)
+            {
+                base.Write(info);
+            }
+        }
+
+        protected override void Write(LogEventInfo logEvent)
+        {
+            base.ArchiveAboveSize = -1;
+
+            long bytesToWriteSize;
+            string newRealFilePath, tmp;
+            lock (this)
+            {
+                try
+                {
+                    if (Logging.Configuration.FileTargetLoggingLevelTecnical != LoggingLevel.Off)
+                    {
+                        bytesToWriteSize = this.CompiledLayout.GetFormattedMessage(logEvent).Length;
+
+                        if (this.ArchiveAboveXmlSize != -1 && this.ArchiveAboveXmlSize < EstimatedFileSize + bytesToWriteSize)
+                        {
+                            FileInfo file = new FileInfo(this._realFilePath);
+                            EstimatedFileSize = file.Length;
+
+                            if (base.ArchiveAboveSize < EstimatedFileSize + bytesToWriteSize)
+                            {
+                                // archento il log attuale e poi creo un nuovo file
+                                // per fare ciò rinomino il file corrente con il nome di archiviazione ed elimino il file principale.
+                                newRealFilePath = this._realFilePath.Substring(0, this._realFilePath.LastIndexOfAny(new char[] { '\\', '/' })) + "\\" +
+                                                    file.CreationTime.ToString("yyyy.MM.dd_HH.mm.ss") + "_Log.xml";
+
+                                this.close();
+
+                                while (true)
+                                {
+                                    tmp = Path.GetExtension(newRealFilePath);
+                                    try
+                                    {
+                                        File.Move(this._realFilePath, newRealFilePath);
+                                        var f = File.Create(this._realFilePath, 1, FileOptions.None);
+                                        f.Close();
+                                        File.SetCreationTime(this._realFilePath, System.DateTime.Now);
+                                        File.Delete(this._realFilePath);
+                                        break;
+                                    }
+                                    catch
+                                    {
+                                        if (tmp != "")
+                                            newRealFilePath = newRealFilePath.Replace(tmp, "_" + tmp);
+                                        else
+                                            newRealFilePath += "_";
+                                    }
+                                }
+                                this.initialize(); // refresh header     
+                            }
+                        }
+                    }
+
+                    if (!String.IsNullOrEmpty(HeaderParking))
+                    {//sostituisco la enf-of-file con l'evento da loggare
+                        var layout = new NLog.Layout(this.FileName);
+                        string path = layout.GetFormattedMessage(new LogEventInfo());
+                        FileInfo file = new FileInfo(path);
+                        this._estimatedFileSize = file.Length + this.CompiledLayout.GetFormattedMessage(logEvent).Length;
+
+                        var input = new StreamReader(path);
+                        var output = new StreamWriter(path + ".tmp");
+                        var writer = new BinaryWriter(output.BaseStream);
+
+                        input.BaseStream.Position = 0;
+                        var reader = new BinaryReader(input.BaseStream);
+
+                        //Copy existing log except of the end-of-file
+                        byte[] oldContent = reader.ReadBytes((int)(file.Length - base.Footer.ToString().Length - Environment.NewLine.Length));
+                        writer.Write(oldContent);
+
+                        input.Close();
+                        output.Close();
+
+                        File.SetCreationTime(path + ".tmp", file.CreationTime);
+                        File.Delete(path);
+                        File.Move(path + ".tmp", path);
+                    }
+                    else
+                        this._estimatedFileSize += this.CompiledLayout.GetFormattedMessage(logEvent).Length;
+                }
+                finally
+                {
+                }
+            }
+
+            base.Write(logEvent);
+
+            lock (HeaderParking)
+            {//ricostruisco l'header precedente
+                if (!String.IsNullOrEmpty(HeaderParking))
+                {
+                    this.Header = HeaderParking;
+                    HeaderParking = "";
+                }
+            }
+        }
+
+        public void close()
+        {
+            base.Close();
+        }
+        protected override void Close()
+        {
+            base.Close();
+
+            lock (HeaderParking)
+            {//ricostruisco l'header precedente
+                if (!String.IsNullOrEmpty(HeaderParking))
+                {
+                    this.Header = HeaderParking;
+                    HeaderParking = "";
+                }
+            }
+        }
+
+
+        public long ArchiveAboveXmlSize
+        {
+            get { return this._archiveAboveXmlSize; }
+            set { this._archiveAboveXmlSize = value; }
+        }
+        private string HeaderParking
+        {
+            get { return this._headerParking; }
+            set { this._headerParking = value; }
+        }
+        public long EstimatedFileSize
+        {
+            get { return this._estimatedFileSize; }
+            set { this._estimatedFileSize = value; }
+        }
+
+        private void truncateFile()
+        {
+
+        }
+    }
+}
