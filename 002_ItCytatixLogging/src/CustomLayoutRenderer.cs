@@ -15,15 +15,6 @@ namespace It.Cytatix.Logging
         internal bool addXmlTags = false;
         internal int  estimatedDataBufferSize = 0;
 
-        protected override int GetEstimatedBufferSize(LogEventInfo logEvent)
-        {
-            if (estimatedBufferSize == -1)
-            {
-                estimatedBufferSize = estimatedDataBufferSize + this.name.Length * 2 + 5;
-            }
-            return this.estimatedBufferSize;
-        }
-
         protected override void Append(StringBuilder builder, LogEventInfo logEvent)
         {
             try
@@ -33,7 +24,7 @@ namespace It.Cytatix.Logging
                 if (!string.IsNullOrEmpty(key))
                 {
                     if (addXmlTags) builder.Append(string.Format("|{0}:", this.name));
-                    builder.Append(this.ApplyPadding(key));
+                    builder.Append(key);
                 }  
             }
             catch { }
@@ -42,8 +33,8 @@ namespace It.Cytatix.Logging
         protected virtual string GetData(LogEventInfo logEvent)
         {
             string retValue = "";
-            if (logEvent.Context.Contains(name))
-                retValue = logEvent.Context[name].ToString();
+            if (logEvent.Properties.ContainsKey(name))
+                retValue = logEvent.Properties[name].ToString();
             else if (System.Web.HttpContext.Current != null &&
                     System.Web.HttpContext.Current.Session != null &&
                     System.Web.HttpContext.Current.Session[name] != null)

@@ -6,7 +6,6 @@ using NLog.Config;
 namespace It.Cytatix.Logging
 {
     [LayoutRenderer("idpath")]
-    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
     class IdPathLayoutRenderer : CustomLayoutRenderer
     {
         public IdPathLayoutRenderer()
@@ -19,7 +18,6 @@ namespace It.Cytatix.Logging
 
 
     [LayoutRenderer("idpathxml")]
-    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
     class IdPathXmlLayoutRenderer: IdPathLayoutRenderer
     {
         public IdPathXmlLayoutRenderer()

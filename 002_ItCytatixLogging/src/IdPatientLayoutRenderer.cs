@@ -5,7 +5,6 @@ using NLog.Config;
 
 namespace It.Cytatix.Logging
 {
-    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
     [LayoutRenderer("idpatient")]
     class IdPatientLayoutRenderer : CustomLayoutRenderer 
 	{
@@ -18,7 +17,6 @@ namespace It.Cytatix.Logging
     }
 
     [LayoutRenderer("idpatientxml")]
-    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
     class IdPatientXmlLayoutRenderer : IdPatientLayoutRenderer
     {
         public IdPatientXmlLayoutRenderer()

@@ -5,7 +5,6 @@ using System.Web;
 
 namespace It.Cytatix.Logging
 {
-    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
     [LayoutRenderer("ipaddress")]
     class IpAddressLayoutRenderer : CustomLayoutRenderer
     {
@@ -26,7 +25,6 @@ namespace It.Cytatix.Logging
         }
     }
 
-    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
     [LayoutRenderer("ipaddressxml")]
     class IpAddressXmlLayoutRenderer : IpAddressLayoutRenderer
     {

@@ -5,7 +5,6 @@ using NLog.Config;
 
 namespace It.Cytatix.Logging
 {
-	[NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
 	[LayoutRenderer("key")]
     class KeyLayoutRenderer: CustomLayoutRenderer 
 	{
@@ -33,7 +32,6 @@ namespace It.Cytatix.Logging
         }
     }
 
-    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
     [LayoutRenderer("keyxml")]
     class KeyXmlLayoutRenderer : KeyLayoutRenderer
     {

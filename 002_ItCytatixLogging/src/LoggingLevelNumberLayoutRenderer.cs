@@ -5,32 +5,26 @@ using NLog.Config;
 
 namespace It.Cytatix.Logging
 {
-    [NotSupportedRuntime(Framework = NLog.Config.RuntimeFramework.DotNetCompactFramework)]
     [LayoutRenderer("levelnumber")]
     public class LoggingLevelNumberLayoutRenderer : LayoutRenderer
     {
-
-        protected override int GetEstimatedBufferSize(LogEventInfo logEvent)
-        {
-            return 2;
-        }
 
         protected override void Append(StringBuilder builder, LogEventInfo logEvent)
         {
             try
             {
           if (logEvent.Level == LogLevel.Trace || logEvent.Level == LogLevel.Debug)
-                    builder.Append(this.ApplyPadding("10"));
+                    builder.Append("10");
                 else if (logEvent.Level == LogLevel.Info)
-                    builder.Append(this.ApplyPadding("20"));
+                    builder.Append("20");
                 else if (logEvent.Level == LogLevel.Warn)
-                    builder.Append(this.ApplyPadding("30"));
+                    builder.Append("30");
                 else if (logEvent.Level == LogLevel.Error)
-                    builder.Append(this.ApplyPadding("40"));
+                    builder.Append("40");
                 else if (logEvent.Level == LogLevel.Fatal)
-                    builder.Append(this.ApplyPadding("50"));
+                    builder.Append("50");
                 else if (logEvent.Level == LogLevel.Off)
-                    builder.Append(this.ApplyPadding("10"));
+                    builder.Append("10");
             }
             catch {}
         }

@@ -15,30 +15,25 @@ namespace It.Cytatix.Logging
         private long _archiveAboveXmlSize = -1;
         private string _headerParking = "";
 
-        public override void Flush(System.TimeSpan timeout)
-        {
-            base.Flush(timeout);
-        }
-
         public void initialize()
         {
-            this.Initialize();
+            this.InitializeTarget();
         }
 
 
-        public override void Initialize()
+        protected override void InitializeTarget()
         {
             base.ArchiveAboveSize = -1;
-            base.Initialize();
+            base.InitializeTarget();
 
-            var layout = new NLog.Layout(this.FileName);
-            this._realFilePath = layout.GetFormattedMessage(new LogEventInfo());       // store the real FilePath
+            var layout = this.FileName;
+            this._realFilePath = layout.Render(new LogEventInfo());       // store the real FilePath
 
             if (System.IO.File.Exists(this._realFilePath))
             {
                 lock (HeaderParking)
                 {
-                    HeaderParking = this.Header;
+                    HeaderParking = (this.Header as NLog.Layouts.SimpleLayout)?.Text ?? "";
                     this.Header = "";
                 }
 
@@ -52,34 +47,6 @@ namespace It.Cytatix.Logging
 
 
 
-        protected override byte[] GetBytesToWrite(LogEventInfo logEvent)
-        {
-            return base.GetBytesToWrite(logEvent);
-        }
-
-        public override void PopulateLayouts(NLog.LayoutCollection layouts)
-        {
-            base.PopulateLayouts(layouts);
-            return;
-        }
-
-        protected override int NeedsStackTrace()
-        {
-            return base.NeedsStackTrace();
-        }
-
-        public override NLog.ILayout CompiledLayout
-        {
-            get
-            {
-                return base.CompiledLayout;
-            }
-            set
-            {
-                base.CompiledLayout = value;
-            }
-        }
-
         protected override byte[] TransformBytes(byte[] bytes)
         {
             return base.TransformBytes(bytes);
@@ -90,13 +57,14 @@ namespace It.Cytatix.Logging
             return base.GetHashCode();
         }
 
-        protected override void Write(LogEventInfo[] logEvents)
+        protected override void Write(System.Collections.Generic.IList<NLog.Common.AsyncLogEventInfo> logEvents)
         {
             base.ArchiveAboveSize = -1;
 
-            foreach (LogEventInfo info in logEvents)
+            foreach (NLog.Common.AsyncLogEventInfo info in logEvents)
             {
-                base.Write(info);
+                base.Write(info.LogEvent);
+                info.Continuation(null);
             }
         }
 
@@ -112,7 +80,7 @@ namespace It.Cytatix.Logging
                 {
                     if (Logging.Configuration.FileTargetLoggingLevelTecnical != LoggingLevel.Off)
                     {
-                        bytesToWriteSize = this.CompiledLayout.GetFormattedMessage(logEvent).Length;
+                        bytesToWriteSize = this.Layout.Render(logEvent).Length;
 
                         if (this.ArchiveAboveXmlSize != -1 && this.ArchiveAboveXmlSize < EstimatedFileSize + bytesToWriteSize)
                         {
@@ -155,10 +123,10 @@ namespace It.Cytatix.Logging
 
                     if (!String.IsNullOrEmpty(HeaderParking))
                     {//sostituisco la enf-of-file con l'evento da loggare
-                        var layout = new NLog.Layout(this.FileName);
-                        string path = layout.GetFormattedMessage(new LogEventInfo());
+                        var layout = this.FileName;
+                        string path = layout.Render(new LogEventInfo());
                         FileInfo file = new FileInfo(path);
-                        this._estimatedFileSize = file.Length + this.CompiledLayout.GetFormattedMessage(logEvent).Length;
+                        this._estimatedFileSize = file.Length + this.Layout.Render(logEvent).Length;
 
                         var input = new StreamReader(path);
                         var output = new StreamWriter(path + ".tmp");
@@ -168,7 +136,7 @@ namespace It.Cytatix.Logging
                         var reader = new BinaryReader(input.BaseStream);
 
                         //Copy existing log except of the end-of-file
-                        byte[] oldContent = reader.ReadBytes((int)(file.Length - base.Footer.ToString().Length - Environment.NewLine.Length));
+                        byte[] oldContent = reader.ReadBytes((int)(file.Length - base.Footer.Render(logEvent).Length - Environment.NewLine.Length));
                         writer.Write(oldContent);
 
                         input.Close();
@@ -179,7 +147,7 @@ namespace It.Cytatix.Logging
                         File.Move(path + ".tmp", path);
                     }
                     else
-                        this._estimatedFileSize += this.CompiledLayout.GetFormattedMessage(logEvent).Length;
+                        this._estimatedFileSize += this.Layout.Render(logEvent).Length;
                 }
                 finally
                 {
@@ -200,11 +168,11 @@ namespace It.Cytatix.Logging
 
         public void close()
         {
-            base.Close();
+            base.CloseTarget();
         }
-        protected override void Close()
+        protected override void CloseTarget()
         {
-            base.Close();
+            base.CloseTarget();
 
             lock (HeaderParking)
             {//ricostruisco l'header precedente
