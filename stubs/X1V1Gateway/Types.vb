@@ -1,0 +1,210 @@
+' Stand-in for the data types of the X1V1 gateway client library: endpoints, security token,
+' gateway error, XDS.b documents, metadata and query filter, DSUB policy, patient data.
+' Plain classes, sent to the gateway server with DataContractSerializer.
+Imports System.Runtime.Serialization
+
+Namespace Eu.Teltaza.X1V1Gateway
+
+    Public Class EndpointConfiguration
+        Public Property Url As String = ""
+        Public Property Version As SoapVersion = SoapVersion.Soap_v1_2
+        ''' <summary>Milliseconds.</summary>
+        Public Property SendTimeout As Integer = 60000
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(url As String, version As SoapVersion, sendTimeout As Integer)
+            Me.Url = url
+            Me.Version = version
+            Me.SendTimeout = sendTimeout
+        End Sub
+    End Class
+
+    Public Class X1V1SecurityToken
+        Public Property Id As String
+        Public Property UserName As String
+        Public Property CodiceFiscale As String
+        Public Property Version As Integer
+        Public Property Expires As Date
+        ''' <summary>The signed assertion issued by the security service.</summary>
+        Public Property Assertion As String
+    End Class
+
+    ''' <summary>A SOAP fault returned by the gateway; Message is the fault reason.</summary>
+    Public Class X1V1GatewayException
+        Inherits Exception
+
+        Public ReadOnly Property Code As String
+        Public ReadOnly Property Subcode As String
+        Public ReadOnly Property Reason As String
+        Public ReadOnly Property Detail As String
+
+        Public Sub New(code As String, subcode As String, reason As String, detail As String)
+            MyBase.New(reason)
+            Me.Code = code
+            Me.Subcode = subcode
+            Me.Reason = reason
+            Me.Detail = detail
+        End Sub
+    End Class
+
+    Public Class AffinityDomainMetadataValue
+        Public Property ClassificationScheme As String
+        Public Property DisplayName As String
+        Public Property codingScheme As String
+        Public Property Value As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(classificationScheme As String, displayName As String, codingScheme As String, value As String)
+            Me.ClassificationScheme = classificationScheme
+            Me.DisplayName = displayName
+            Me.codingScheme = codingScheme
+            Me.Value = value
+        End Sub
+    End Class
+
+    ''' <summary>Metadata by name; reading a name not yet present adds an empty value.</summary>
+    <CollectionDataContract(Namespace:=X1V1Soap.Ns, ItemName:="entry", KeyName:="name", ValueName:="value")>
+    Public Class AffinityDomainMetadataCollection
+        Inherits Dictionary(Of String, AffinityDomainMetadataValue)
+
+        Default Public Shadows Property Item(name As String) As AffinityDomainMetadataValue
+            Get
+                If Not ContainsKey(name) Then MyBase.Item(name) = New AffinityDomainMetadataValue()
+                Return MyBase.Item(name)
+            End Get
+            Set(value As AffinityDomainMetadataValue)
+                MyBase.Item(name) = value
+            End Set
+        End Property
+    End Class
+
+    Public Class PatientIdentifier
+        Public Property ID As String
+        Public Property AuthorityDomainId As String
+    End Class
+
+    Public Class Address
+        Public Property StreetAddress As String
+        Public Property City As String
+        Public Property ZipCode As String
+        Public Property Province As String
+        Public Property Country As String
+    End Class
+
+    <KnownType(GetType(X1V1MPIPatient))>
+    Public Class XDSbSourcePatientInfo
+        Public Property PatientId As String
+        Public Property FamilyName As String
+        Public Property GivenName As String
+        Public Property BirthDate As Date
+        Public Property Gender As String
+        Public Property LegalAddress As New Address
+    End Class
+
+    Public Class X1V1MPIPatient
+        Inherits XDSbSourcePatientInfo
+    End Class
+
+    Public Class XDSbAuthor
+        Public Property Id As String
+        Public Property DomainId As String
+        Public Property FamilyName As String
+        Public Property GivenName As String
+        Public Property authorInstitution As New List(Of String)
+        Public Property authorRole As New List(Of String)
+        Public Property authorSpecialty As New List(Of String)
+        Public Property authorTelecommunication As New List(Of String)
+    End Class
+
+    Public Class XDSbDocumentMetadata
+        Public Property XDSDocumentEntryUniqueId As String
+        Public Property EntryUUID As String
+        Public Property RepositoryUniqueId As String
+        Public Property Status As XDSbStatus = XDSbStatus.Approved
+        Public Property creationTime As Date
+        Public Property Name As String
+        Public Property Description As String
+        Public Property mimeType As String
+        Public Property patientId As New PatientIdentifier
+        Public Property sourcePatientInfo As XDSbSourcePatientInfo = New X1V1MPIPatient
+        Public Property Authors As New List(Of XDSbAuthor)
+        Public Property AffinityDomainMetadata As New AffinityDomainMetadataCollection
+        Public Property AdditionalSlots As New Dictionary(Of String, List(Of String))
+    End Class
+
+    Public Class XDSbDocument
+        Inherits XDSbDocumentMetadata
+
+        Public Property FileByteStream As Byte()
+
+        <IgnoreDataMember>
+        Public Property DocumentUniqueId As String
+            Get
+                Return XDSDocumentEntryUniqueId
+            End Get
+            Set(value As String)
+                XDSDocumentEntryUniqueId = value
+            End Set
+        End Property
+
+        <IgnoreDataMember>
+        Public Property DocumentName As String
+            Get
+                Return Name
+            End Get
+            Set(value As String)
+                Name = value
+            End Set
+        End Property
+
+        <IgnoreDataMember>
+        Public Property DocumentDescription As String
+            Get
+                Return Description
+            End Get
+            Set(value As String)
+                Description = value
+            End Set
+        End Property
+    End Class
+
+    Public Class XDSbDocumentSet
+        Public Property SourceId As String
+        Public Property SubmissionUniqueId As String
+        Public Property ContentTypeCode As New AffinityDomainMetadataValue
+        Public Property DocumentEntries As New List(Of XDSbDocument)
+    End Class
+
+    ''' <summary>Registry stored query parameters; empty values and MinValue dates do not filter.</summary>
+    Public Class XDSbStoredQueryFilter
+        Public Property XDSDocumentEntryPatientId As New PatientIdentifier
+        Public Property XDSDocumentEntryStatus As XDSbStatus = XDSbStatus.Approved
+        Public Property XDSDocumentEntryAuthorPerson As XDSbAuthor
+        Public Property XDSDocumentEntryCreationTimeFrom As Date
+        Public Property XDSDocumentEntryCreationTimeTo As Date
+        Public Property XDSDocumentEntryHealthcareFacilityTypeCode As New List(Of String)
+        Public Property XDSDocumentEntryClassCode As New List(Of String)
+        Public Property XDSDocumentEntryTypeCode As New List(Of String)
+        Public Property XDSDocumentEntryPracticeSettingCode As New List(Of String)
+        Public Property XDSDocumentEntryEventCodeList As New List(Of String)
+        Public Property XDSDocumentEntryConfidentialityCode As New List(Of String)
+        Public Property XDSDocumentEntryFormatCode As New List(Of String)
+        Public Property XDSDocumentEntryUniqueId As String
+        Public Property XDSDocumentEntryEntryUUID As String
+        Public Property XDSDocumentEntryNosologico As String
+        Public Property XDSDocumentEntryIdProntoSoccorso As String
+        Public Property XDSDocumentEntryIdentificativoOrdine As String
+        Public Property CustomFilters As New Dictionary(Of String, String)
+    End Class
+
+    Public Class X1V1SubscriptionPolicy
+        Public Property UserId As String
+        Public Property Role As String
+        Public Property SourceId As String
+    End Class
+
+End Namespace
