@@ -6,8 +6,6 @@ Imports Eu.Teltaza.X1V1Gateway
 ''' from those of the other wrappers.
 ''' </summary>
 <Serializable(), _
-Guid("bbbef029-0000-0000-0000-000000000028"), _
-ClassInterface(ClassInterfaceType.None), _
 ComClass("bbbef029-0000-0000-0000-000000000028", "bbbef029-0000-0000-0001-000000000028", "bbbef029-0000-0001-0001-000000000028")> _
 Public Class WrpDiagnosi
     Public Const ClassId As String = "bbbef029-0000-0000-0000-000000000028"

@@ -6,8 +6,6 @@ Imports Eu.Teltaza.X1V1Gateway
 ''' references held by the gateway object. The accessors below keep the two in step.
 ''' </summary>
 <Serializable(), _
-Guid("bbbef029-0000-0000-0000-000000000030"), _
-ClassInterface(ClassInterfaceType.None), _
 ComClass("bbbef029-0000-0000-0000-000000000030", "bbbef029-0000-0000-0001-000000000030", "bbbef029-0000-0001-0001-000000000030")> _
 Public Class WrpEsenzionePersona
     Public Const ClassId As String = "bbbef029-0000-0000-0000-000000000030"

@@ -6,8 +6,6 @@ Imports Eu.Teltaza.X1V1Gateway
 ''' registered clients lose the class.
 ''' </summary>
 <Serializable(), _
-Guid("bbbef029-0000-0000-0000-000000000034"), _
-ClassInterface(ClassInterfaceType.None), _
 ComClass("bbbef029-0000-0000-0000-000000000034", "bbbef029-0000-0000-0001-000000000034", "bbbef029-0000-0001-0001-000000000034")> _
 Public Class WrpMedico
     Public Const ClassId As String = "bbbef029-0000-0000-0000-000000000034"

@@ -6,8 +6,6 @@ Imports Eu.Teltaza.X1V1Gateway
 ''' clients registered against them stop finding the class.
 ''' </summary>
 <Serializable(), _
-Guid("bbbef029-0000-0000-0000-000000000035"), _
-ClassInterface(ClassInterfaceType.None), _
 ComClass("bbbef029-0000-0000-0000-000000000035", "bbbef029-0000-0000-0001-000000000035", "bbbef029-0000-0001-0001-000000000035")> _
 Public Class WrpNazione
     Public Const ClassId As String = "bbbef029-0000-0000-0000-000000000035"

@@ -8,8 +8,6 @@ Imports System.Collections.ObjectModel
 
 ''' </summary> 
 <Serializable(), _
-Guid("bbbef029-0000-0000-0000-000000000036"), _
-ClassInterface(ClassInterfaceType.None), _
 ComClass(WrpX1V1Patient.ClassId, WrpX1V1Patient.InterfaceId, WrpX1V1Patient.EventsId)> _
 Public Class WrpX1V1Patient
 

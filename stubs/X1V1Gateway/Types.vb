@@ -24,7 +24,13 @@ Namespace Eu.Teltaza.X1V1Gateway
     Public Class X1V1SecurityToken
         Public Property Id As String
         Public Property UserName As String
+        Public Property Givename As String
+        Public Property Lastname As String
         Public Property CodiceFiscale As String
+        Public Property Issuer As String
+        Public Property ValueType As String
+        Public Property SessionIndex As String
+        Public Property Created As Date
         Public Property Version As Integer
         Public Property Expires As Date
         ''' <summary>The signed assertion issued by the security service.</summary>
@@ -84,7 +90,46 @@ Namespace Eu.Teltaza.X1V1Gateway
 
     Public Class PatientIdentifier
         Public Property ID As String
+        Public Property IDAssigningAuthority As New AssigningAuthority
+        Public Property IDTypeCode As String
+        Public Property EffectiveDate As Date?
+        Public Property ExpirationDate As Date?
+
+        <IgnoreDataMember>
         Public Property AuthorityDomainId As String
+            Get
+                Return IDAssigningAuthority.UniversalID
+            End Get
+            Set(value As String)
+                IDAssigningAuthority.UniversalID = value
+            End Set
+        End Property
+
+        Public Function getId() As String
+            Return ID
+        End Function
+
+        Public Sub setId(value As String)
+            ID = value
+        End Sub
+
+        Public Function ShallowCopy() As PatientIdentifier
+            Return CType(MemberwiseClone(), PatientIdentifier)
+        End Function
+    End Class
+
+    ''' <summary>Ids of the documents related to a document, by kind of association.</summary>
+    Public Class XDSbAssociations
+        Public Property IsReplacedBy As String
+        Public Property Replaces As String
+        Public Property HasAppend As New List(Of String)
+        Public Property IsAppendedTo As String
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return {IsReplacedBy, Replaces, IsAppendedTo}.Count(Function(v) Not String.IsNullOrEmpty(v)) + If(HasAppend?.Count, 0)
+            End Get
+        End Property
     End Class
 
     Public Class Address
