@@ -168,7 +168,7 @@ Partial Public Class WrpX1V1PatientManager
     End Sub
 
     ''' <summary>
-    ''' Reading this copies the base client's endpoints onto the gateway each time. Endpoints
+    ''' Reading this copies the base client's endpoints and token onto the gateway each time. Endpoints
     ''' changed on the base after construction therefore reach the next call. The setter copies
     ''' in the opposite direction.
     ''' </summary>
@@ -177,6 +177,7 @@ Partial Public Class WrpX1V1PatientManager
 
             _X1V1PatientManager.WebServiceEndpoint = objX1V1GatewayClientBase.WebServiceEndpoint
             _X1V1PatientManager.SecurityEndpoint = objX1V1GatewayClientBase.SecurityEndpoint
+            _X1V1PatientManager.SecurityToken = objX1V1GatewayClientBase.SecurityToken
 
             Return _X1V1PatientManager
 

@@ -1,6 +1,7 @@
 ' Stand-in for the client classes of the X1V1 gateway library: logging base, client base with
 ' the security token service and raw SOAP requests, XDS.b registry/repository manager and DSUB
 ' manager. They send the calls of X1V1Soap over HTTP to the endpoint URLs that the caller sets.
+Imports Eu.Teltaza.X1V1Gateway.X1V1Soap
 Imports System.IO
 Imports System.Net
 Imports System.Security.Cryptography.Xml
@@ -16,6 +17,9 @@ Namespace Eu.Teltaza.X1V1Gateway
         Private _logLevelFile As LoggingLevel = LoggingLevel.Error
 
         Public Property DelegateLogCall As LogFunction
+        ''' <summary>Kept for the callers; the stand-in logs to no database.</summary>
+        Public Property LogConnectionString As String
+        Public Property LogLevel_Database As LoggingLevel = LoggingLevel.Off
 
         ''' <summary>Lowest level written to the log file; also sets the xml file target's level.</summary>
         Public Property LogLevel_File As LoggingLevel
@@ -159,6 +163,33 @@ Namespace Eu.Teltaza.X1V1Gateway
             Return FindDocuments(filter, token, XDSbQueryReturnType.LeafClass).FirstOrDefault()
         End Function
 
+        ''' <summary>Runs the stored query queryId with the filter.</summary>
+        Public Function RegistryStoredQuery(filter As XDSbStoredQueryFilter, queryId As String, returnType As XDSbQueryReturnType) As List(Of XDSbDocumentMetadata)
+            Dim result As Object() = Invoke(WebServiceEndpoint, "FindDocuments", filter, returnType, queryId)
+            Return result(0)
+        End Function
+
+        ''' <summary>The first document found, with its associations to other documents filled in.</summary>
+        Public Function GetDocumentsAndAssociations(filter As XDSbStoredQueryFilter, ByRef associations As XDSbAssociations) As XDSbDocumentMetadata
+            Dim result As Object() = Invoke(WebServiceEndpoint, "GetDocumentsAndAssociations", filter)
+            associations = result(1)
+            Return result(0)
+        End Function
+
+        ''' <summary>Replaces the metadata of the document with logical id lId at version previousVersion.</summary>
+        Public Sub MetadataUpdateDocumentSet(documentSet As XDSbDocumentSet, repositoryUniqueId As String, lId As String, previousVersion As Integer, Optional associationPropagation As Boolean? = Nothing)
+            Invoke(WebServiceEndpoint, "MetadataUpdateDocumentSet", documentSet, repositoryUniqueId, lId, previousVersion)
+        End Sub
+
+        Public Sub StatusUpdateDocumentSet(documentSet As XDSbDocumentSet, patientId As PatientIdentifier, targetObject As String, originalStatus As XDSbStatus, newStatus As XDSbStatus)
+            Invoke(WebServiceEndpoint, "StatusUpdateDocumentSet", patientId, targetObject, originalStatus, newStatus)
+        End Sub
+
+        ''' <summary>Records that sourceObject appends targetObject.</summary>
+        Public Sub SubmitAssociationUpdateDocumentSet(documentSet As XDSbDocumentSet, patientId As PatientIdentifier, sourceObject As String, targetObject As String)
+            Invoke(WebServiceEndpoint, "SubmitAssociationUpdateDocumentSet", patientId, sourceObject, targetObject)
+        End Sub
+
         Public Function RetrieveDocumentSet(documentUniqueId As String, repositoryUniqueId As String) As XDSbDocument
             Return Invoke(WebServiceEndpoint, "RetrieveDocumentSet", documentUniqueId, repositoryUniqueId)
         End Function
@@ -194,6 +225,14 @@ Namespace Eu.Teltaza.X1V1Gateway
     Public Class X1V1GatewayClaim
         Public Property URI As String
         Public Property WSID As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(uri As String, wsid As String)
+            Me.URI = uri
+            Me.WSID = wsid
+        End Sub
     End Class
 
 End Namespace

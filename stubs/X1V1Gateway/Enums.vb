@@ -39,8 +39,8 @@ Namespace Eu.Teltaza.X1V1Gateway
 
     Public Enum XDSbAssociationType
         HasMember = 0
-        RPLC = 1
-        APND = 2
+        Replace = 1
+        Transform = 2
     End Enum
 
     Public Enum DSUBTopicExpression

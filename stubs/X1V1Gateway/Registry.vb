@@ -57,10 +57,10 @@ Namespace Eu.Teltaza.X1V1Gateway
         Public Property CognomeNome As String
         Public Property CodiceFiscale As String
         Public Property Sesso As String
-        Public Property DataNascita As Date
+        Public Property DataNascita As Date?
         Public Property CodiceTipoMedico As String
         Public Property DescrizioneTipoMedico As String
-        Public Property DataCessazione As Date
+        Public Property DataCessazione As Date?
         Public Property CodiceDistretto As Integer?
         Public Property TelefonoPerAssistiti As String
     End Class

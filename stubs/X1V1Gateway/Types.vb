@@ -64,6 +64,10 @@ Namespace Eu.Teltaza.X1V1Gateway
         Public Sub New()
         End Sub
 
+        Public Sub New(classificationScheme As String)
+            Me.ClassificationScheme = classificationScheme
+        End Sub
+
         Public Sub New(classificationScheme As String, displayName As String, codingScheme As String, value As String)
             Me.ClassificationScheme = classificationScheme
             Me.DisplayName = displayName
@@ -138,6 +142,20 @@ Namespace Eu.Teltaza.X1V1Gateway
         Public Property ZipCode As String
         Public Property Province As String
         Public Property Country As String
+        Public Property Code As String
+    End Class
+
+    Public Class ExternalIdentifier
+        Public Property IdentificationScheme As String
+        Public Property Value As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(identificationScheme As String, value As String)
+            Me.IdentificationScheme = identificationScheme
+            Me.Value = value
+        End Sub
     End Class
 
     <KnownType(GetType(X1V1MPIPatient))>
@@ -145,9 +163,15 @@ Namespace Eu.Teltaza.X1V1Gateway
         Public Property PatientId As String
         Public Property FamilyName As String
         Public Property GivenName As String
-        Public Property BirthDate As Date
+        Public Property BirthDate As Date?
         Public Property Gender As String
         Public Property LegalAddress As New Address
+        Public Property BirthAddress As New Address
+        Public Property AdditionalIdentifiers As New List(Of PatientIdentifier)
+
+        Public Function ShallowCopy() As XDSbSourcePatientInfo
+            Return CType(MemberwiseClone(), XDSbSourcePatientInfo)
+        End Function
     End Class
 
     Public Class X1V1MPIPatient
@@ -163,6 +187,10 @@ Namespace Eu.Teltaza.X1V1Gateway
         Public Property authorRole As New List(Of String)
         Public Property authorSpecialty As New List(Of String)
         Public Property authorTelecommunication As New List(Of String)
+
+        Public Function ShallowCopy() As XDSbAuthor
+            Return CType(MemberwiseClone(), XDSbAuthor)
+        End Function
     End Class
 
     Public Class XDSbDocumentMetadata
@@ -179,12 +207,21 @@ Namespace Eu.Teltaza.X1V1Gateway
         Public Property Authors As New List(Of XDSbAuthor)
         Public Property AffinityDomainMetadata As New AffinityDomainMetadataCollection
         Public Property AdditionalSlots As New Dictionary(Of String, List(Of String))
-    End Class
-
-    Public Class XDSbDocument
-        Inherits XDSbDocumentMetadata
-
-        Public Property FileByteStream As Byte()
+        Public Property sourcePatientId As New PatientIdentifier
+        Public Property languageCode As String
+        Public Property Hash As String
+        Public Property Size As Integer
+        Public Property serviceStartTime As Date
+        Public Property serviceStopTime As Date
+        Public Property extrinsicObjectId As String
+        Public Property XDSDocumentEntryNosologico As String
+        Public Property XDSDocumentEntryIdProntoSoccorso As String
+        Public Property XDSDocumentEntryIdentificativoOrdine As String
+        Public Property AdditionalExternalIdentifiers As New Dictionary(Of String, ExternalIdentifier)
+        Public Property EventCodeList As New List(Of EventCodeValue)
+        ''' <summary>Logical id and version, kept by the registry across metadata updates.</summary>
+        Public Property LogicalId As String
+        Public Property Version As Integer
 
         <IgnoreDataMember>
         Public Property DocumentUniqueId As String
@@ -195,6 +232,31 @@ Namespace Eu.Teltaza.X1V1Gateway
                 XDSDocumentEntryUniqueId = value
             End Set
         End Property
+    End Class
+
+    Public Class XDSbDocument
+        Inherits XDSbDocumentMetadata
+
+        Public Property FileByteStream As Byte()
+        Public Property DocumentLanguage As String
+
+        ''' <summary>The document's metadata; setting it copies the values that are set.</summary>
+        <IgnoreDataMember>
+        Public Property Metadata As XDSbDocumentMetadata
+            Get
+                Return Me
+            End Get
+            Set(value As XDSbDocumentMetadata)
+                For Each p In GetType(XDSbDocumentMetadata).GetProperties()
+                    Dim v = p.GetValue(value)
+                    If p.CanWrite AndAlso v IsNot Nothing Then p.SetValue(Me, v)
+                Next
+            End Set
+        End Property
+
+        Public Function ShallowCopy() As XDSbDocument
+            Return CType(MemberwiseClone(), XDSbDocument)
+        End Function
 
         <IgnoreDataMember>
         Public Property DocumentName As String
@@ -222,6 +284,13 @@ Namespace Eu.Teltaza.X1V1Gateway
         Public Property SubmissionUniqueId As String
         Public Property ContentTypeCode As New AffinityDomainMetadataValue
         Public Property DocumentEntries As New List(Of XDSbDocument)
+        Public Property RegistryPackageId As String
+        Public Property Authors As New List(Of XDSbAuthor)
+        Public Property UseDocEntryAuthorFlag As Boolean
+
+        Public Function ShallowCopy() As XDSbDocumentSet
+            Return CType(MemberwiseClone(), XDSbDocumentSet)
+        End Function
     End Class
 
     ''' <summary>Registry stored query parameters; empty values and MinValue dates do not filter.</summary>

@@ -2,6 +2,7 @@
 ' stand-in on http://127.0.0.1:<port>/ from memory. Security token service, XDS.b registry and
 ' repository, DSUB subscriptions and pull points, MPI patients, raw SOAP requests.
 ' Start: X1V1GatewayServer.exe <port> <user:password:codicefiscale> ...
+Imports Eu.Teltaza.X1V1Gateway.X1V1Soap
 Imports System.Net
 Imports System.Security.Cryptography
 Imports System.Security.Cryptography.Xml
@@ -17,6 +18,10 @@ Namespace Eu.Teltaza.X1V1Gateway
         Private ReadOnly _tokens As New Dictionary(Of String, X1V1SecurityToken)
         Private ReadOnly _documents As New List(Of XDSbDocument)
         Private ReadOnly _subscriptions As New Dictionary(Of String, String)
+        ''' <summary>Associations between documents: {kind, source unique id, target unique id}.</summary>
+        Private ReadOnly _associations As New List(Of String())
+        Private ReadOnly _contexts As New Dictionary(Of String, Dictionary(Of String, X1V1ContextObject))
+        Private ReadOnly _patients As New List(Of X1V1Patient)
         Private ReadOnly _key As RSA = RSA.Create()
 
         Public ReadOnly Property BaseUrl As String
@@ -143,7 +148,29 @@ Namespace Eu.Teltaza.X1V1Gateway
                     If doc Is Nothing Then Throw Failure("Document " & args(0) & " not found in repository " & args(1))
                     Return doc
                 Case "ProvideAndRegisterDocumentSet"
-                    Return Register(args(0))
+                    Return Register(args(0), args(1), args(2))
+                Case "GetDocumentsAndAssociations"
+                    Dim doc = _documents.FirstOrDefault(Function(d) Matches(d, args(0)))
+                    If doc Is Nothing Then Return New Object() {Nothing, New XDSbAssociations()}
+                    Return New Object() {Metadata(doc), Associations(doc.XDSDocumentEntryUniqueId)}
+                Case "MetadataUpdateDocumentSet"
+                    Dim entry As XDSbDocument = args(0).DocumentEntries(0)
+                    Dim doc = _documents.FirstOrDefault(Function(d) d.LogicalId = args(2) AndAlso d.RepositoryUniqueId = args(1) AndAlso d.Status = XDSbStatus.Approved)
+                    If doc Is Nothing OrElse doc.Version <> args(3) Then Throw Failure("Document " & args(2) & " version " & args(3) & " not found")
+                    entry.FileByteStream = doc.FileByteStream
+                    entry.XDSDocumentEntryUniqueId = doc.XDSDocumentEntryUniqueId
+                    doc.Status = XDSbStatus.Deprecated
+                    Store(entry, doc.LogicalId, doc.Version + 1)
+                    Return Nothing
+                Case "StatusUpdateDocumentSet"
+                    Dim doc = _documents.FirstOrDefault(Function(d) (d.XDSDocumentEntryUniqueId = args(1) OrElse d.EntryUUID = args(1)) AndAlso d.Status = args(2))
+                    If doc Is Nothing Then Throw Failure("Document " & args(1) & " with status " & CType(args(2), XDSbStatus).ToString() & " not found")
+                    doc.Status = args(3)
+                    Return Nothing
+                Case "SubmitAssociationUpdateDocumentSet"
+                    If Find(args(1)) Is Nothing OrElse Find(args(2)) Is Nothing Then Throw Failure("Documents " & args(1) & ", " & args(2) & " not found")
+                    _associations.Add({"APND", Find(args(1)).XDSDocumentEntryUniqueId, Find(args(2)).XDSDocumentEntryUniqueId})
+                    Return Nothing
                 Case "SubscribeRequest"
                     Dim id = "urn:uuid:" & Guid.NewGuid().ToString()
                     _subscriptions(id) = ""
@@ -155,6 +182,24 @@ Namespace Eu.Teltaza.X1V1Gateway
                     Return _subscriptions(id)
                 Case "UnsubscribeRequest"
                     If Not _subscriptions.Remove(args(0)) Then Throw Failure("Subscription " & args(0) & " not found")
+                    Return Nothing
+                Case "SetValue"
+                    If Not _contexts.ContainsKey(args(0)) Then _contexts(args(0)) = New Dictionary(Of String, X1V1ContextObject)
+                    For Each o As X1V1ContextObject In args(1)
+                        _contexts(args(0))(o.ObjectName) = o
+                    Next
+                    Return Nothing
+                Case "GetValue"
+                    Dim all = If(_contexts.ContainsKey(args(0)), _contexts(args(0)), New Dictionary(Of String, X1V1ContextObject))
+                    Dim names As List(Of String) = args(1)
+                    Return all.Values.Where(Function(o) names Is Nothing OrElse names.Contains(o.ObjectName)).ToList()
+                Case "GetX1V1ContextObject"
+                    Dim found As X1V1ContextObject = Nothing
+                    If _contexts.ContainsKey(args(0)) Then _contexts(args(0)).TryGetValue(args(1), found)
+                    If found Is Nothing AndAlso args(2) Then Throw Failure("Context object " & args(1) & " not found for user " & args(0))
+                    Return found
+                Case "ClearAllValue"
+                    _contexts.Remove(args(0))
                     Return Nothing
                 Case Else
                     Return Patients(name, args)
@@ -179,14 +224,43 @@ Namespace Eu.Teltaza.X1V1Gateway
             Return codes Is Nothing OrElse codes.Count = 0 OrElse (doc.AffinityDomainMetadata.ContainsKey(name) AndAlso codes.Contains(doc.AffinityDomainMetadata(name).Value))
         End Function
 
+        ''' <summary>The registry's view of a document: its metadata without the content.</summary>
         Private Shared Function Metadata(doc As XDSbDocument) As XDSbDocumentMetadata
-            Return New XDSbDocumentMetadata With {.XDSDocumentEntryUniqueId = doc.XDSDocumentEntryUniqueId, .EntryUUID = doc.EntryUUID,
-                .RepositoryUniqueId = doc.RepositoryUniqueId, .Status = doc.Status, .creationTime = doc.creationTime, .Name = doc.Name,
-                .Description = doc.Description, .mimeType = doc.mimeType, .patientId = doc.patientId, .sourcePatientInfo = doc.sourcePatientInfo,
-                .Authors = doc.Authors, .AffinityDomainMetadata = doc.AffinityDomainMetadata, .AdditionalSlots = doc.AdditionalSlots}
+            Dim m As New XDSbDocumentMetadata
+            For Each p In GetType(XDSbDocumentMetadata).GetProperties().Where(Function(x) x.CanWrite)
+                p.SetValue(m, p.GetValue(doc))
+            Next
+            Return m
         End Function
 
-        Private Function Register(documentSet As XDSbDocumentSet) As String
+        Private Function Find(id As String) As XDSbDocument
+            Return _documents.LastOrDefault(Function(d) d.XDSDocumentEntryUniqueId = id OrElse d.EntryUUID = id)
+        End Function
+
+        Private Function Associations(uniqueId As String) As XDSbAssociations
+            Dim result As New XDSbAssociations
+            For Each a In _associations
+                If a(0) = "RPLC" AndAlso a(1) = uniqueId Then result.Replaces = a(2)
+                If a(0) = "RPLC" AndAlso a(2) = uniqueId Then result.IsReplacedBy = a(1)
+                If a(0) = "APND" AndAlso a(1) = uniqueId Then result.IsAppendedTo = a(2)
+                If a(0) = "APND" AndAlso a(2) = uniqueId Then result.HasAppend.Add(a(1))
+            Next
+            Return result
+        End Function
+
+        Private Sub Store(doc As XDSbDocument, logicalId As String, version As Integer)
+            doc.EntryUUID = "urn:uuid:" & Guid.NewGuid().ToString()
+            doc.LogicalId = If(logicalId, doc.EntryUUID)
+            doc.Version = version
+            doc.RepositoryUniqueId = RepositoryUniqueId
+            doc.Status = XDSbStatus.Approved
+            _documents.Add(doc)
+        End Sub
+
+        ''' <summary>Relation Replace deprecates the related document and records the association.</summary>
+        Private Function Register(documentSet As XDSbDocumentSet, relation As XDSbAssociationType, related As String) As String
+            Dim target = If(String.IsNullOrEmpty(related), Nothing, Find(related))
+            If relation = XDSbAssociationType.Replace AndAlso target Is Nothing Then Throw Failure("Related document " & related & " not found")
             For Each doc In documentSet.DocumentEntries
                 If String.IsNullOrEmpty(doc.XDSDocumentEntryUniqueId) Then Throw Failure("Document without unique id")
                 If _documents.Any(Function(d) d.XDSDocumentEntryUniqueId = doc.XDSDocumentEntryUniqueId) Then
@@ -194,16 +268,58 @@ Namespace Eu.Teltaza.X1V1Gateway
                 End If
             Next
             For Each doc In documentSet.DocumentEntries
-                doc.EntryUUID = "urn:uuid:" & Guid.NewGuid().ToString()
-                doc.RepositoryUniqueId = RepositoryUniqueId
-                doc.Status = XDSbStatus.Approved
-                _documents.Add(doc)
+                Store(doc, Nothing, 1)
+                If relation = XDSbAssociationType.Replace Then
+                    target.Status = XDSbStatus.Deprecated
+                    _associations.Add({"RPLC", doc.XDSDocumentEntryUniqueId, target.XDSDocumentEntryUniqueId})
+                End If
             Next
             Return String.Join(";", documentSet.DocumentEntries.Select(Function(d) d.XDSDocumentEntryUniqueId))
         End Function
 
+        ''' <summary>The master patient index.</summary>
         Private Function Patients(name As String, args As Object()) As Object
+            Select Case name
+                Case "InsertPatient"
+                    Dim p As X1V1Patient = args(0)
+                    If String.IsNullOrEmpty(p.CodiceFiscale) Then Throw Failure("Patient without codice fiscale")
+                    If _patients.Any(Function(x) x.CodiceFiscale = p.CodiceFiscale) Then Throw Failure("Patient " & p.CodiceFiscale & " already present")
+                    p.IdPersona = _patients.Count + 1
+                    p.IdMaster = "M" & p.IdPersona
+                    If String.IsNullOrEmpty(p.IdRegionalePersona) Then p.IdRegionalePersona = "R" & p.IdPersona
+                    p.UtenteInserimento = args(1)
+                    p.FonteInserimento = args(2)
+                    p.TimestampInserimento = Date.Now
+                    _patients.Add(p)
+                    Return p.IdPersona
+                Case "UpdatePatient"
+                    Dim p As X1V1Patient = args(0)
+                    Dim i = _patients.FindIndex(Function(x) x.IdPersona = p.IdPersona)
+                    If i < 0 Then Throw Failure("Patient " & p.IdPersona & " not found")
+                    p.UtenteUltimaModifica = args(1)
+                    p.FonteUltimaModifica = args(2)
+                    p.TimestampUltimaModifica = Date.Now
+                    _patients(i) = p
+                    Return Nothing
+                Case "FindPatients"
+                    Dim f As X1V1PatientQueryFilter = args(0)
+                    Return _patients.Where(Function(p) Matches(p, f)).Take(If(args(2) > 0, args(2), Integer.MaxValue)).ToList()
+                Case "GetPatient"
+                    Dim found = _patients.FirstOrDefault(Function(p) CStr(CallByName(p, args(0), CallType.Get)) = CStr(args(1)))
+                    If found Is Nothing Then Throw Failure("Patient with " & args(0) & " " & args(1) & " not found")
+                    Return found
+            End Select
             Throw Failure("Unknown action " & name)
+        End Function
+
+        ''' <summary>Every field set in the filter must be equal; surname and name match case-insensitively from the start.</summary>
+        Private Shared Function Matches(p As X1V1Patient, f As X1V1PatientQueryFilter) As Boolean
+            Dim same = Function(a As Object, b As Object) b Is Nothing OrElse CStr(b) = "" OrElse Equals(a, b)
+            Dim starts = Function(a As String, b As String) String.IsNullOrEmpty(b) OrElse (a IsNot Nothing AndAlso a.StartsWith(b, StringComparison.OrdinalIgnoreCase))
+            Return same(p.IdPersona, f.IdPersona) AndAlso same(p.IdRegionalePersona, f.IdRegionalePersona) AndAlso same(p.IdMaster, f.IdMaster) AndAlso
+                same(p.TesseraSanitaria, f.TesseraSanitaria) AndAlso same(p.CodiceFiscale, f.CodiceFiscale) AndAlso starts(p.Cognome, f.Cognome) AndAlso
+                starts(p.Nome, f.Nome) AndAlso same(p.Sesso, f.Sesso) AndAlso same(p.DataNascita, f.DataNascita) AndAlso
+                same(p.CodiceInternoComuneNascita, f.CodiceInternoComuneNascita) AndAlso same(p.CodiceSTP, f.CodiceSTP) AndAlso same(p.CodiceTEAM, f.CodiceTEAM)
         End Function
     End Class
 
