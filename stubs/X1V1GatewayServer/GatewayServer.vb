@@ -145,7 +145,6 @@ Namespace Eu.Teltaza.X1V1Gateway
                     Return New Object() {found, Issue(token.UserName, _users(token.UserName)(1), token.Version)}
                 Case "RetrieveDocumentSet"
                     Dim doc = _documents.FirstOrDefault(Function(d) d.XDSDocumentEntryUniqueId = args(0) AndAlso d.RepositoryUniqueId = args(1))
-                    If doc Is Nothing Then Throw Failure("Document " & args(0) & " not found in repository " & args(1))
                     Return doc
                 Case "ProvideAndRegisterDocumentSet"
                     Return Register(args(0), args(1), args(2))
