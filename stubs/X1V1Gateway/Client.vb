@@ -35,7 +35,7 @@ Namespace Eu.Teltaza.X1V1Gateway
         Protected Sub Log(level As LoggingLevel, message As String, Optional idPatient As String = "", Optional key1 As String = "", Optional key2 As String = "")
             DelegateLogCall?.Invoke(level, message)
             If level < _logLevelFile Then Return
-            Dim e As New NLog.LogEventInfo(NLog.LogLevel.FromOrdinal(CInt(level) \ 10 - 1), Logger.Name, message)
+            Dim e As New NLog.LogEventInfo(NLog.LogLevel.FromString(level.ToString()), Logger.Name, message)
             e.Properties("idpatient") = idPatient
             e.Properties("key1") = key1
             e.Properties("key2") = key2

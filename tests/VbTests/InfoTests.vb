@@ -118,3 +118,27 @@ Public Class InfoTests
         Assert.Equal({"Uno", "Due"}, result.Cast(Of String)().ToArray())
     End Sub
 End Class
+
+''' <summary>The gateway library logs through NLog with the shipped NLog.config.</summary>
+Public Class GatewayLoggingTests
+    Implements IClassFixture(Of GatewayFixture)
+
+    Private ReadOnly _url As String
+
+    Public Sub New(gw As GatewayFixture)
+        _url = gw.Url
+    End Sub
+
+    <Fact>
+    Public Sub AFailedCall_IsWrittenToTheXmlLogWithItsAction()
+        Dim info As New MTX1V1.Info
+        info.getDocumenti_registry(_url, _url, "sconosciuto", "x", "X", "", "", "", "")
+        NLog.LogManager.Flush()
+        Dim log = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "logs", "Log.xml"))
+        Dim entry = log.Split({"<event "}, StringSplitOptions.None).Last(Function(e) e.Contains("sconosciuto"))
+        Assert.Contains("level=""40""", entry)
+        Assert.Contains("logger=""X1V1Gateway""", entry)
+        Assert.Contains("data=""RequestSecurityToken|key2:" & _url & """", entry)
+        Assert.Contains("RequestSecurityToken: Authentication failed for user sconosciuto", entry)
+    End Sub
+End Class
