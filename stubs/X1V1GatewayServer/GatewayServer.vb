@@ -98,7 +98,7 @@ Namespace Eu.Teltaza.X1V1Gateway
             Dim args = content.Elements().Select(Function(e) FromXml(e)).ToArray()
             If name = "RequestSecurityToken" Then Return ToXml("Result", Issue(args(0), args(1), args(2)))
             Dim token = CheckToken(request, "SecurityToken")
-            Return ToXml("Result", Execute(name, args, token, request))
+            Return ToXml("Result", Execute(name, args, token))
         End Function
 
         Private Function Issue(userName As String, password As String, version As Integer) As X1V1SecurityToken
@@ -106,8 +106,13 @@ Namespace Eu.Teltaza.X1V1Gateway
             If userName Is Nothing OrElse Not _users.TryGetValue(userName, user) OrElse user(1) <> password Then
                 Throw New X1V1GatewayException("Sender", "FailedAuthentication", "Authentication failed for user " & userName, "")
             End If
+            Return NewToken(userName, version)
+        End Function
+
+        ''' <summary>A signed token for a user already authenticated.</summary>
+        Private Function NewToken(userName As String, version As Integer) As X1V1SecurityToken
             Dim token As New X1V1SecurityToken With {.Id = "_" & Guid.NewGuid().ToString("N"), .UserName = userName,
-                .CodiceFiscale = user(2), .Version = version, .Expires = Date.Now.AddHours(1)}
+                .CodiceFiscale = _users(userName)(2), .Version = version, .Expires = Date.Now.AddHours(1)}
             token.Assertion = Sign(token)
             _tokens(token.Id) = token
             Return token
@@ -138,11 +143,11 @@ Namespace Eu.Teltaza.X1V1Gateway
             Return token
         End Function
 
-        Private Function Execute(name As String, args As Object(), token As X1V1SecurityToken, request As XDocument) As Object
+        Private Function Execute(name As String, args As Object(), token As X1V1SecurityToken) As Object
             Select Case name
                 Case "FindDocuments"
                     Dim found = _documents.Where(Function(d) Matches(d, args(0))).Select(AddressOf Metadata).ToList()
-                    Return New Object() {found, Issue(token.UserName, _users(token.UserName)(1), token.Version)}
+                    Return New Object() {found, NewToken(token.UserName, token.Version)}
                 Case "RetrieveDocumentSet"
                     Dim doc = _documents.FirstOrDefault(Function(d) d.XDSDocumentEntryUniqueId = args(0) AndAlso d.RepositoryUniqueId = args(1))
                     Return doc
@@ -167,8 +172,9 @@ Namespace Eu.Teltaza.X1V1Gateway
                     doc.Status = args(3)
                     Return Nothing
                 Case "SubmitAssociationUpdateDocumentSet"
-                    If Find(args(1)) Is Nothing OrElse Find(args(2)) Is Nothing Then Throw Failure("Documents " & args(1) & ", " & args(2) & " not found")
-                    _associations.Add({"APND", Find(args(1)).XDSDocumentEntryUniqueId, Find(args(2)).XDSDocumentEntryUniqueId})
+                    Dim source = Find(args(1)), target = Find(args(2))
+                    If source Is Nothing OrElse target Is Nothing Then Throw Failure("Documents " & args(1) & ", " & args(2) & " not found")
+                    _associations.Add({"APND", source.XDSDocumentEntryUniqueId, target.XDSDocumentEntryUniqueId})
                     Return Nothing
                 Case "SubscribeRequest"
                     Dim id = "urn:uuid:" & Guid.NewGuid().ToString()
