@@ -285,8 +285,8 @@ Namespace DocumentRegistryManager
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
      System.Diagnostics.DebuggerStepThroughAttribute()>  _
     Friend Class DocumentRegistryPortTypeClient
-        Inherits System.ServiceModel.ClientBase(Of MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType)
-        Implements MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType
+        Inherits System.ServiceModel.ClientBase(Of Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType)
+        Implements Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType
 
         ''' <summary>
         ''' This constructor, and the one that takes only a name, read the endpoint from application
@@ -317,49 +317,49 @@ Namespace DocumentRegistryManager
         End Sub
 
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function DocumentRegistryManager_DocumentRegistryPortType_GetMetadataClinicalDocument(ByVal request As MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentRequest) As MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentResponse Implements MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType.GetMetadataClinicalDocument
+        Public Function DocumentRegistryManager_DocumentRegistryPortType_GetMetadataClinicalDocument(ByVal request As Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentRequest) As Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentResponse Implements Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType.GetMetadataClinicalDocument
             Return MyBase.Channel.GetMetadataClinicalDocument(request)
         End Function
 
         ''' <summary>
         ''' The string becomes the request body unchanged, and nothing on the client validates it.
         ''' </summary>
-        Public Function GetMetadataClinicalDocument(ByVal GetMetadataClinicalDocumentRequest1 As String) As MedirLibrary.DocumentRegistryManager.AdhocQueryResponse
-            Dim inValue As MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentRequest = New MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentRequest()
+        Public Function GetMetadataClinicalDocument(ByVal GetMetadataClinicalDocumentRequest1 As String) As Global.MedirLibrary.DocumentRegistryManager.AdhocQueryResponse
+            Dim inValue As Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentRequest = New Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentRequest()
             inValue.GetMetadataClinicalDocumentRequest1 = GetMetadataClinicalDocumentRequest1
             ' Casting Me to the contract interface routes the call through the explicit
             ' implementation above, which forwards it to the channel. The wrapper is built before
             ' the call and unpacked after it.
-            Dim retVal As MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentResponse = CType(Me, MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType).GetMetadataClinicalDocument(inValue)
+            Dim retVal As Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentResponse = CType(Me, Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType).GetMetadataClinicalDocument(inValue)
             Return retVal.AdhocQueryResponse
         End Function
 
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function DocumentRegistryManager_DocumentRegistryPortType_GetMetadataClinicalDocuments(ByVal request As MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsRequest) As MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsResponse Implements MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType.GetMetadataClinicalDocuments
+        Public Function DocumentRegistryManager_DocumentRegistryPortType_GetMetadataClinicalDocuments(ByVal request As Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsRequest) As Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsResponse Implements Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType.GetMetadataClinicalDocuments
             Return MyBase.Channel.GetMetadataClinicalDocuments(request)
         End Function
 
-        Public Function GetMetadataClinicalDocuments(ByVal QueryRequest As QueryRequestType) As MedirLibrary.DocumentRegistryManager.AdhocQueryResponse
-            Dim inValue As MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsRequest = New MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsRequest()
+        Public Function GetMetadataClinicalDocuments(ByVal QueryRequest As QueryRequestType) As Global.MedirLibrary.DocumentRegistryManager.AdhocQueryResponse
+            Dim inValue As Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsRequest = New Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsRequest()
             inValue.QueryRequest = QueryRequest
-            Dim retVal As MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsResponse = CType(Me, MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType).GetMetadataClinicalDocuments(inValue)
+            Dim retVal As Global.MedirLibrary.DocumentRegistryManager.GetMetadataClinicalDocumentsResponse = CType(Me, Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType).GetMetadataClinicalDocuments(inValue)
             Return retVal.AdhocQueryResponse
         End Function
 
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function DocumentRegistryManager_DocumentRegistryPortType_LocateDocument(ByVal request As MedirLibrary.DocumentRegistryManager.LocateDocumentRequest) As MedirLibrary.DocumentRegistryManager.LocateDocumentResponse Implements MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType.LocateDocument
+        Public Function DocumentRegistryManager_DocumentRegistryPortType_LocateDocument(ByVal request As Global.MedirLibrary.DocumentRegistryManager.LocateDocumentRequest) As Global.MedirLibrary.DocumentRegistryManager.LocateDocumentResponse Implements Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType.LocateDocument
             Return MyBase.Channel.LocateDocument(request)
         End Function
 
         Public Function LocateDocument(ByVal LocateDocumentRequest1 As String) As String
-            Dim inValue As MedirLibrary.DocumentRegistryManager.LocateDocumentRequest = New MedirLibrary.DocumentRegistryManager.LocateDocumentRequest()
+            Dim inValue As Global.MedirLibrary.DocumentRegistryManager.LocateDocumentRequest = New Global.MedirLibrary.DocumentRegistryManager.LocateDocumentRequest()
             inValue.LocateDocumentRequest1 = LocateDocumentRequest1
-            Dim retVal As MedirLibrary.DocumentRegistryManager.LocateDocumentResponse = CType(Me, MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType).LocateDocument(inValue)
+            Dim retVal As Global.MedirLibrary.DocumentRegistryManager.LocateDocumentResponse = CType(Me, Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType).LocateDocument(inValue)
             Return retVal.LocateDocumentResponse1
         End Function
 
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function DocumentRegistryManager_DocumentRegistryPortType_SubmissionRequest(ByVal request As MedirLibrary.DocumentRegistryManager.SubmissionRequestRequest) As MedirLibrary.DocumentRegistryManager.SubmissionRequestResponse Implements MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType.SubmissionRequest
+        Public Function DocumentRegistryManager_DocumentRegistryPortType_SubmissionRequest(ByVal request As Global.MedirLibrary.DocumentRegistryManager.SubmissionRequestRequest) As Global.MedirLibrary.DocumentRegistryManager.SubmissionRequestResponse Implements Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType.SubmissionRequest
             Return MyBase.Channel.SubmissionRequest(request)
         End Function
 
@@ -368,9 +368,9 @@ Namespace DocumentRegistryManager
         ''' registry reports is left for the caller to check.
         ''' </summary>
         Public Function SubmissionRequest(ByVal SubmitObjectsRequest As SubmitObjectsRequest) As RegistryResponseType
-            Dim inValue As MedirLibrary.DocumentRegistryManager.SubmissionRequestRequest = New MedirLibrary.DocumentRegistryManager.SubmissionRequestRequest()
+            Dim inValue As Global.MedirLibrary.DocumentRegistryManager.SubmissionRequestRequest = New Global.MedirLibrary.DocumentRegistryManager.SubmissionRequestRequest()
             inValue.SubmitObjectsRequest = SubmitObjectsRequest
-            Dim retVal As MedirLibrary.DocumentRegistryManager.SubmissionRequestResponse = CType(Me, MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType).SubmissionRequest(inValue)
+            Dim retVal As Global.MedirLibrary.DocumentRegistryManager.SubmissionRequestResponse = CType(Me, Global.MedirLibrary.DocumentRegistryManager.DocumentRegistryPortType).SubmissionRequest(inValue)
             Return retVal.RegistryResponse
         End Function
     End Class

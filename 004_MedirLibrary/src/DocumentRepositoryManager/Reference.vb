@@ -102,8 +102,8 @@ Namespace DocumentRepositoryManager
     <System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")>  _
     Friend Class DocumentRepositoryPortTypeClient
-        Inherits System.ServiceModel.ClientBase(Of MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType)
-        Implements MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType
+        Inherits System.ServiceModel.ClientBase(Of Global.MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType)
+        Implements Global.MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType
         
         ''' <summary>
         ''' Uses the only client endpoint in configuration for this contract. ClientBase throws if
@@ -142,32 +142,32 @@ Namespace DocumentRepositoryManager
         ''' hidden from the editor so callers use ProvideDocument below.
         ''' </summary>
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Function DocumentRepositoryManager_DocumentRepositoryPortType_ProvideDocument(ByVal request As MedirLibrary.DocumentRepositoryManager.ProvideDocumentRequest) As MedirLibrary.DocumentRepositoryManager.ProvideDocumentResponse Implements MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType.ProvideDocument
+        Function DocumentRepositoryManager_DocumentRepositoryPortType_ProvideDocument(ByVal request As Global.MedirLibrary.DocumentRepositoryManager.ProvideDocumentRequest) As Global.MedirLibrary.DocumentRepositoryManager.ProvideDocumentResponse Implements Global.MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType.ProvideDocument
             Return MyBase.Channel.ProvideDocument(request)
         End Function
         
         Public Function ProvideDocument(ByVal ProvideDocumentRequest1 As ProvideDocumentRequestType) As ProvideDocumentResponseType
-            Dim inValue As MedirLibrary.DocumentRepositoryManager.ProvideDocumentRequest = New MedirLibrary.DocumentRepositoryManager.ProvideDocumentRequest()
+            Dim inValue As Global.MedirLibrary.DocumentRepositoryManager.ProvideDocumentRequest = New Global.MedirLibrary.DocumentRepositoryManager.ProvideDocumentRequest()
             inValue.ProvideDocumentRequest1 = ProvideDocumentRequest1
             ' Casting to the interface routes the call through the explicit member above and so
             ' onto the channel, not back into this overload.
-            Dim retVal As MedirLibrary.DocumentRepositoryManager.ProvideDocumentResponse = CType(Me,MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType).ProvideDocument(inValue)
+            Dim retVal As Global.MedirLibrary.DocumentRepositoryManager.ProvideDocumentResponse = CType(Me,Global.MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType).ProvideDocument(inValue)
             ' Only the inner body type is returned, so the message wrapper never reaches the
             ' caller.
             Return retVal.ProvideDocumentResponse1
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Function DocumentRepositoryManager_DocumentRepositoryPortType_RetrieveDocument(ByVal request As MedirLibrary.DocumentRepositoryManager.RetrieveDocumentRequest) As MedirLibrary.DocumentRepositoryManager.RetrieveDocumentResponse Implements MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType.RetrieveDocument
+        Function DocumentRepositoryManager_DocumentRepositoryPortType_RetrieveDocument(ByVal request As Global.MedirLibrary.DocumentRepositoryManager.RetrieveDocumentRequest) As Global.MedirLibrary.DocumentRepositoryManager.RetrieveDocumentResponse Implements Global.MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType.RetrieveDocument
             Return MyBase.Channel.RetrieveDocument(request)
         End Function
         
         Public Function RetrieveDocument(ByVal RetrieveDocumentRequest1 As RetrieveDocumentRequestType) As RetrieveDocumentResponseType
-            Dim inValue As MedirLibrary.DocumentRepositoryManager.RetrieveDocumentRequest = New MedirLibrary.DocumentRepositoryManager.RetrieveDocumentRequest()
+            Dim inValue As Global.MedirLibrary.DocumentRepositoryManager.RetrieveDocumentRequest = New Global.MedirLibrary.DocumentRepositoryManager.RetrieveDocumentRequest()
             inValue.RetrieveDocumentRequest1 = RetrieveDocumentRequest1
             ' Same routing as ProvideDocument: wrap the body, call through the interface, and
             ' return only the inner response.
-            Dim retVal As MedirLibrary.DocumentRepositoryManager.RetrieveDocumentResponse = CType(Me,MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType).RetrieveDocument(inValue)
+            Dim retVal As Global.MedirLibrary.DocumentRepositoryManager.RetrieveDocumentResponse = CType(Me,Global.MedirLibrary.DocumentRepositoryManager.DocumentRepositoryPortType).RetrieveDocument(inValue)
             Return retVal.RetrieveDocumentResponse1
         End Function
     End Class

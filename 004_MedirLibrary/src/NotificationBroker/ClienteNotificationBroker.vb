@@ -13,8 +13,8 @@ Namespace NotificationBroker
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0"),
      System.Diagnostics.DebuggerStepThroughAttribute(),
      System.Runtime.Serialization.DataContractAttribute(Name:="FaultExceptionBase", NameSpace:="urn:medir:business:notificationbroker:service:1.0"),
-     System.Runtime.Serialization.KnownTypeAttribute(GetType(MedirLibrary.NotificationBroker.GetNotificationsFaultException)),
-     System.Runtime.Serialization.KnownTypeAttribute(GetType(MedirLibrary.NotificationBroker.ExpirationFaultException))>
+     System.Runtime.Serialization.KnownTypeAttribute(GetType(Global.MedirLibrary.NotificationBroker.GetNotificationsFaultException)),
+     System.Runtime.Serialization.KnownTypeAttribute(GetType(Global.MedirLibrary.NotificationBroker.ExpirationFaultException))>
     Class FaultExceptionBase
         Inherits Object
         Implements System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged
@@ -87,7 +87,7 @@ Namespace NotificationBroker
      System.Runtime.Serialization.DataContractAttribute(Name:="GetNotificationsFaultException", NameSpace:="urn:medir:business:notificationbroker:service:1.0"),
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>
     Class GetNotificationsFaultException
-        Inherits MedirLibrary.NotificationBroker.FaultExceptionBase
+        Inherits Global.MedirLibrary.NotificationBroker.FaultExceptionBase
     End Class
 
     <System.Serializable(),
@@ -95,7 +95,7 @@ Namespace NotificationBroker
      System.Runtime.Serialization.DataContractAttribute(Name:="ExpirationFaultException", NameSpace:="urn:medir:business:notificationbroker:service:1.0"),
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>
     Class ExpirationFaultException
-        Inherits MedirLibrary.NotificationBroker.FaultExceptionBase
+        Inherits Global.MedirLibrary.NotificationBroker.FaultExceptionBase
     End Class
 
     <System.Diagnostics.DebuggerStepThroughAttribute(),

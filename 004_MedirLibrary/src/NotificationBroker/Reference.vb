@@ -65,7 +65,7 @@ Namespace NotificationBroker
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>  _
     Friend Class Delivery
-        Inherits MedirLibrary.NotificationBroker.MessageBase
+        Inherits Global.MedirLibrary.NotificationBroker.MessageBase
         
         Private BindingTypeField As String
         
@@ -130,7 +130,7 @@ Namespace NotificationBroker
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>  _
     Friend Class Identifier
-        Inherits MedirLibrary.NotificationBroker.MessageBase
+        Inherits Global.MedirLibrary.NotificationBroker.MessageBase
         
         Private UniqueIDField As String
         
@@ -156,7 +156,7 @@ Namespace NotificationBroker
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>  _
     Friend Class NotificationResponse
-        Inherits MedirLibrary.NotificationBroker.MessageBase
+        Inherits Global.MedirLibrary.NotificationBroker.MessageBase
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
         Private NotificationMessagesField() As NotificationMessage
@@ -204,7 +204,7 @@ Namespace NotificationBroker
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>  _
     Friend Class NotificationMessage
-        Inherits MedirLibrary.NotificationBroker.MessageBase
+        Inherits Global.MedirLibrary.NotificationBroker.MessageBase
         
         Private MessageBodyField As String
         
@@ -280,7 +280,7 @@ Namespace NotificationBroker
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>  _
     Friend Class Notification
-        Inherits MedirLibrary.NotificationBroker.MessageBase
+        Inherits Global.MedirLibrary.NotificationBroker.MessageBase
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
         Private NotificationMessagesField() As NotificationMessage
@@ -323,7 +323,7 @@ Namespace NotificationBroker
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>  _
     Friend Class NotificationRequest
-        Inherits MedirLibrary.NotificationBroker.MessageBase
+        Inherits Global.MedirLibrary.NotificationBroker.MessageBase
         
         ''' <summary>
         ''' When absent this reads as False.

@@ -30,7 +30,7 @@ Namespace PatientIdentityManager
         Private CFField As String
         Private CognomeField As String
         Private NomeField As String
-        Private SessoField As MedirLibrary.PatientIdentityManager.SessoEnum
+        Private SessoField As Global.MedirLibrary.PatientIdentityManager.SessoEnum
         <System.Runtime.Serialization.OptionalFieldAttribute()> _
         Private ComuneNascitaField As String
         ''' <summary>
@@ -41,11 +41,11 @@ Namespace PatientIdentityManager
         Private ComuneResidenzaField As String
         <System.Runtime.Serialization.OptionalFieldAttribute()> _
         Private ProvinciaResidenzaField As String
-        Private SceltaField As MedirLibrary.PatientIdentityManager.Scelta
+        Private SceltaField As Global.MedirLibrary.PatientIdentityManager.Scelta
         <System.Runtime.Serialization.OptionalFieldAttribute()> _
         Private GivenConsentField As String
         <System.Runtime.Serialization.OptionalFieldAttribute()> _
-        Private TutoriLegaliField() As MedirLibrary.PatientIdentityManager.TutoreLegale
+        Private TutoriLegaliField() As Global.MedirLibrary.PatientIdentityManager.TutoreLegale
 
         Public Property ExtensionData() As System.Runtime.Serialization.ExtensionDataObject Implements System.Runtime.Serialization.IExtensibleDataObject.ExtensionData
             Get
@@ -129,11 +129,11 @@ Namespace PatientIdentityManager
         End Property
 
         <System.Runtime.Serialization.DataMemberAttribute(IsRequired:=True, Order:=5)> _
-        Friend Property Sesso() As MedirLibrary.PatientIdentityManager.SessoEnum
+        Friend Property Sesso() As Global.MedirLibrary.PatientIdentityManager.SessoEnum
             Get
                 Return Me.SessoField
             End Get
-            Set(ByVal value As MedirLibrary.PatientIdentityManager.SessoEnum)
+            Set(ByVal value As Global.MedirLibrary.PatientIdentityManager.SessoEnum)
                 ' The enum is compared by value, so setting the same member again raises nothing.
                 If (Me.SessoField.Equals(value) <> True) Then
                     Me.SessoField = value
@@ -201,11 +201,11 @@ Namespace PatientIdentityManager
         End Property
 
         <System.Runtime.Serialization.DataMemberAttribute(IsRequired:=True, Order:=10)> _
-        Friend Property Scelta() As MedirLibrary.PatientIdentityManager.Scelta
+        Friend Property Scelta() As Global.MedirLibrary.PatientIdentityManager.Scelta
             Get
                 Return Me.SceltaField
             End Get
-            Set(ByVal value As MedirLibrary.PatientIdentityManager.Scelta)
+            Set(ByVal value As Global.MedirLibrary.PatientIdentityManager.Scelta)
                 ' Assigning a different Scelta instance raises the event even when its content is
                 ' identical. Editing the current Scelta's properties raises only that Scelta's
                 ' event, not Patient's.
@@ -234,11 +234,11 @@ Namespace PatientIdentityManager
         ''' If the element is absent, the property stays Nothing, not an empty array.
         ''' </summary>
         <System.Runtime.Serialization.DataMemberAttribute(Order:=12)> _
-        Friend Property TutoriLegali() As MedirLibrary.PatientIdentityManager.TutoreLegale()
+        Friend Property TutoriLegali() As Global.MedirLibrary.PatientIdentityManager.TutoreLegale()
             Get
                 Return Me.TutoriLegaliField
             End Get
-            Set(ByVal value() As MedirLibrary.PatientIdentityManager.TutoreLegale)
+            Set(ByVal value() As Global.MedirLibrary.PatientIdentityManager.TutoreLegale)
                 If (Object.ReferenceEquals(Me.TutoriLegaliField, value) <> True) Then
                     Me.TutoriLegaliField = value
                     Me.RaisePropertyChanged("TutoriLegali")

@@ -234,8 +234,8 @@ Namespace PatientIdentityManager
     <System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")>  _
     Friend Class PatientManagementGatewayClient
-        Inherits System.ServiceModel.ClientBase(Of MedirLibrary.PatientIdentityManager.PatientManagementGateway)
-        Implements MedirLibrary.PatientIdentityManager.PatientManagementGateway
+        Inherits System.ServiceModel.ClientBase(Of Global.MedirLibrary.PatientIdentityManager.PatientManagementGateway)
+        Implements Global.MedirLibrary.PatientIdentityManager.PatientManagementGateway
         
         ''' <summary>
         ''' Uses the only endpoint configured for this contract. Throws InvalidOperationException if
@@ -269,47 +269,47 @@ Namespace PatientIdentityManager
         End Sub
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function PatientIdentityManager_PatientManagementGateway_IdentifyPatient(ByVal request As MedirLibrary.PatientIdentityManager.IdentifyPatientRequest) As MedirLibrary.PatientIdentityManager.IdentifyPatientResponse Implements MedirLibrary.PatientIdentityManager.PatientManagementGateway.IdentifyPatient
+        Public Function PatientIdentityManager_PatientManagementGateway_IdentifyPatient(ByVal request As Global.MedirLibrary.PatientIdentityManager.IdentifyPatientRequest) As Global.MedirLibrary.PatientIdentityManager.IdentifyPatientResponse Implements Global.MedirLibrary.PatientIdentityManager.PatientManagementGateway.IdentifyPatient
             ' The channel opens on first use. Transport errors and SOAP faults surface here as
             ' exceptions, not as a Nothing result.
             Return MyBase.Channel.IdentifyPatient(request)
         End Function
         
-        Public Function IdentifyPatient(ByVal OID As String) As MedirLibrary.PatientIdentityManager.Patient
-            Dim inValue As MedirLibrary.PatientIdentityManager.IdentifyPatientRequest = New MedirLibrary.PatientIdentityManager.IdentifyPatientRequest()
+        Public Function IdentifyPatient(ByVal OID As String) As Global.MedirLibrary.PatientIdentityManager.Patient
+            Dim inValue As Global.MedirLibrary.PatientIdentityManager.IdentifyPatientRequest = New Global.MedirLibrary.PatientIdentityManager.IdentifyPatientRequest()
             inValue.OID = OID
             ' The call goes through the contract interface so it lands in the explicit
             ' implementation, the single place that touches the channel. The OID is sent as given,
             ' with no check for Nothing or empty.
-            Dim retVal As MedirLibrary.PatientIdentityManager.IdentifyPatientResponse = CType(Me,MedirLibrary.PatientIdentityManager.PatientManagementGateway).IdentifyPatient(inValue)
+            Dim retVal As Global.MedirLibrary.PatientIdentityManager.IdentifyPatientResponse = CType(Me,Global.MedirLibrary.PatientIdentityManager.PatientManagementGateway).IdentifyPatient(inValue)
             ' The wrapper is discarded, and a Nothing result reaches the caller unchanged.
             Return retVal.IdentifyPatientResult
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function PatientIdentityManager_PatientManagementGateway_LoadScelta(ByVal request As MedirLibrary.PatientIdentityManager.LoadSceltaRequest) As MedirLibrary.PatientIdentityManager.LoadSceltaResponse Implements MedirLibrary.PatientIdentityManager.PatientManagementGateway.LoadScelta
+        Public Function PatientIdentityManager_PatientManagementGateway_LoadScelta(ByVal request As Global.MedirLibrary.PatientIdentityManager.LoadSceltaRequest) As Global.MedirLibrary.PatientIdentityManager.LoadSceltaResponse Implements Global.MedirLibrary.PatientIdentityManager.PatientManagementGateway.LoadScelta
             Return MyBase.Channel.LoadScelta(request)
         End Function
         
-        Public Function LoadScelta(ByVal OID As String) As MedirLibrary.PatientIdentityManager.Scelta
-            Dim inValue As MedirLibrary.PatientIdentityManager.LoadSceltaRequest = New MedirLibrary.PatientIdentityManager.LoadSceltaRequest()
+        Public Function LoadScelta(ByVal OID As String) As Global.MedirLibrary.PatientIdentityManager.Scelta
+            Dim inValue As Global.MedirLibrary.PatientIdentityManager.LoadSceltaRequest = New Global.MedirLibrary.PatientIdentityManager.LoadSceltaRequest()
             inValue.OID = OID
             ' Same route as IdentifyPatient: interface cast, then a single channel call.
-            Dim retVal As MedirLibrary.PatientIdentityManager.LoadSceltaResponse = CType(Me,MedirLibrary.PatientIdentityManager.PatientManagementGateway).LoadScelta(inValue)
+            Dim retVal As Global.MedirLibrary.PatientIdentityManager.LoadSceltaResponse = CType(Me,Global.MedirLibrary.PatientIdentityManager.PatientManagementGateway).LoadScelta(inValue)
             Return retVal.LoadSceltaResult
         End Function
         
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function PatientIdentityManager_PatientManagementGateway_GetStatoFSE(ByVal request As MedirLibrary.PatientIdentityManager.GetStatoFSERequest) As MedirLibrary.PatientIdentityManager.GetStatoFSEResponse Implements MedirLibrary.PatientIdentityManager.PatientManagementGateway.GetStatoFSE
+        Public Function PatientIdentityManager_PatientManagementGateway_GetStatoFSE(ByVal request As Global.MedirLibrary.PatientIdentityManager.GetStatoFSERequest) As Global.MedirLibrary.PatientIdentityManager.GetStatoFSEResponse Implements Global.MedirLibrary.PatientIdentityManager.PatientManagementGateway.GetStatoFSE
             Return MyBase.Channel.GetStatoFSE(request)
         End Function
         
-        Public Function GetStatoFSE(ByVal OID As String) As MedirLibrary.PatientIdentityManager.StatoFSE
-            Dim inValue As MedirLibrary.PatientIdentityManager.GetStatoFSERequest = New MedirLibrary.PatientIdentityManager.GetStatoFSERequest()
+        Public Function GetStatoFSE(ByVal OID As String) As Global.MedirLibrary.PatientIdentityManager.StatoFSE
+            Dim inValue As Global.MedirLibrary.PatientIdentityManager.GetStatoFSERequest = New Global.MedirLibrary.PatientIdentityManager.GetStatoFSERequest()
             inValue.OID = OID
             ' Same route as IdentifyPatient. The caller receives the StatoFSE object itself, whose
             ' members may each be Nothing.
-            Dim retVal As MedirLibrary.PatientIdentityManager.GetStatoFSEResponse = CType(Me,MedirLibrary.PatientIdentityManager.PatientManagementGateway).GetStatoFSE(inValue)
+            Dim retVal As Global.MedirLibrary.PatientIdentityManager.GetStatoFSEResponse = CType(Me,Global.MedirLibrary.PatientIdentityManager.PatientManagementGateway).GetStatoFSE(inValue)
             Return retVal.GetStatoFSEResult
         End Function
     End Class

@@ -15,8 +15,8 @@ Namespace PersonnelManager
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0"),  _
      System.Runtime.Serialization.DataContractAttribute(Name:="Personnel", [Namespace]:="urn:medir:gateways:personnelmanagement:types:1.0"),  _
-     System.Runtime.Serialization.KnownTypeAttribute(GetType(MedirLibrary.PersonnelManager.SistemaSoftware)),  _
-     System.Runtime.Serialization.KnownTypeAttribute(GetType(MedirLibrary.PersonnelManager.Operatore))>  _
+     System.Runtime.Serialization.KnownTypeAttribute(GetType(Global.MedirLibrary.PersonnelManager.SistemaSoftware)),  _
+     System.Runtime.Serialization.KnownTypeAttribute(GetType(Global.MedirLibrary.PersonnelManager.Operatore))>  _
     Friend Class Personnel
         Inherits Object
         Implements System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged
@@ -40,7 +40,7 @@ Namespace PersonnelManager
         Private OIDField As String
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
-        Private StatoAttivitaField As MedirLibrary.PersonnelManager.StatoAttivita
+        Private StatoAttivitaField As Global.MedirLibrary.PersonnelManager.StatoAttivita
         
         Private CodiceFiscaleField As String
         
@@ -102,7 +102,7 @@ Namespace PersonnelManager
         End Property
         
         <System.Runtime.Serialization.DataMemberAttribute(Order:=3)>  _
-        Friend Property StatoAttivita() As MedirLibrary.PersonnelManager.StatoAttivita
+        Friend Property StatoAttivita() As Global.MedirLibrary.PersonnelManager.StatoAttivita
             Get
                 Return Me.StatoAttivitaField
             End Get
@@ -158,7 +158,7 @@ Namespace PersonnelManager
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
         Private DataInizioField As Date
         
-        Private TipoStatoField As MedirLibrary.PersonnelManager.TipoStatoAttivita
+        Private TipoStatoField As Global.MedirLibrary.PersonnelManager.TipoStatoAttivita
         
         <Global.System.ComponentModel.BrowsableAttribute(false)>  _
         Public Property ExtensionData() As System.Runtime.Serialization.ExtensionDataObject Implements System.Runtime.Serialization.IExtensibleDataObject.ExtensionData
@@ -208,7 +208,7 @@ Namespace PersonnelManager
         ''' Required: a reply without TipoStato fails to deserialize.
         ''' </summary>
         <System.Runtime.Serialization.DataMemberAttribute(IsRequired:=true)>  _
-        Friend Property TipoStato() As MedirLibrary.PersonnelManager.TipoStatoAttivita
+        Friend Property TipoStato() As Global.MedirLibrary.PersonnelManager.TipoStatoAttivita
             Get
                 Return Me.TipoStatoField
             End Get
@@ -238,14 +238,14 @@ Namespace PersonnelManager
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0"),  _
      System.Runtime.Serialization.DataContractAttribute(Name:="Operatore", [Namespace]:="urn:medir:gateways:personnelmanagement:types:1.0")>  _
     Friend Class Operatore
-        Inherits MedirLibrary.PersonnelManager.Personnel
+        Inherits Global.MedirLibrary.PersonnelManager.Personnel
         
         Private CognomeField As String
         
         Private NomeField As String
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
-        Private SessoField As MedirLibrary.PersonnelManager.SessoEnum
+        Private SessoField As Global.MedirLibrary.PersonnelManager.SessoEnum
         
         Private LuogoNascitaField As String
         
@@ -255,7 +255,7 @@ Namespace PersonnelManager
         Private NazionalitaField As String
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
-        Private OwnResponsibilityListField As MedirLibrary.PersonnelManager.OwnResponsibilityOperator
+        Private OwnResponsibilityListField As Global.MedirLibrary.PersonnelManager.OwnResponsibilityOperator
         
         ''' <summary>
         ''' Cognome, Nome, LuogoNascita and DataNascita are all required. A reply lacking any of
@@ -291,7 +291,7 @@ Namespace PersonnelManager
         ''' Sesso is optional; when the element is absent the field keeps its default value.
         ''' </summary>
         <System.Runtime.Serialization.DataMemberAttribute()>  _
-        Friend Property Sesso() As MedirLibrary.PersonnelManager.SessoEnum
+        Friend Property Sesso() As Global.MedirLibrary.PersonnelManager.SessoEnum
             Get
                 Return Me.SessoField
             End Get
@@ -344,7 +344,7 @@ Namespace PersonnelManager
         End Property
         
         <System.Runtime.Serialization.DataMemberAttribute(Order:=6)>  _
-        Friend Property OwnResponsibilityList() As MedirLibrary.PersonnelManager.OwnResponsibilityOperator
+        Friend Property OwnResponsibilityList() As Global.MedirLibrary.PersonnelManager.OwnResponsibilityOperator
             Get
                 Return Me.OwnResponsibilityListField
             End Get
@@ -368,7 +368,7 @@ Namespace PersonnelManager
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0"),  _
      System.Runtime.Serialization.DataContractAttribute(Name:="SistemaSoftware", [Namespace]:="urn:medir:gateways:personnelmanagement:types:1.0")>  _
     Friend Class SistemaSoftware
-        Inherits MedirLibrary.PersonnelManager.Personnel
+        Inherits Global.MedirLibrary.PersonnelManager.Personnel
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
         Private DescrizioneField As String

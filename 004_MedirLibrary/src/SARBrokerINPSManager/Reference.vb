@@ -221,23 +221,23 @@ Namespace SARBrokerINPSManager
         ''' </summary>
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=0), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public medico As MedirLibrary.SARBrokerINPSManager.redattore
+        Public medico As Global.MedirLibrary.SARBrokerINPSManager.redattore
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=1), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public lavoratore As MedirLibrary.SARBrokerINPSManager.lavoratore
+        Public lavoratore As Global.MedirLibrary.SARBrokerINPSManager.lavoratore
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=2), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public residenza As MedirLibrary.SARBrokerINPSManager.indirizzo
+        Public residenza As Global.MedirLibrary.SARBrokerINPSManager.indirizzo
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=3), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public reperibilita As MedirLibrary.SARBrokerINPSManager.reperibilita
+        Public reperibilita As Global.MedirLibrary.SARBrokerINPSManager.reperibilita
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=4), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public malattia As MedirLibrary.SARBrokerINPSManager.malattia
+        Public malattia As Global.MedirLibrary.SARBrokerINPSManager.malattia
         
         Public Sub New()
             MyBase.New
@@ -247,7 +247,7 @@ Namespace SARBrokerINPSManager
         ''' This only copies references, with no Nothing check. A member left as Nothing is omitted
         ''' from the body, because the elements are not nullable.
         ''' </summary>
-        Public Sub New(ByVal medico As MedirLibrary.SARBrokerINPSManager.redattore, ByVal lavoratore As MedirLibrary.SARBrokerINPSManager.lavoratore, ByVal residenza As MedirLibrary.SARBrokerINPSManager.indirizzo, ByVal reperibilita As MedirLibrary.SARBrokerINPSManager.reperibilita, ByVal malattia As MedirLibrary.SARBrokerINPSManager.malattia)
+        Public Sub New(ByVal medico As Global.MedirLibrary.SARBrokerINPSManager.redattore, ByVal lavoratore As Global.MedirLibrary.SARBrokerINPSManager.lavoratore, ByVal residenza As Global.MedirLibrary.SARBrokerINPSManager.indirizzo, ByVal reperibilita As Global.MedirLibrary.SARBrokerINPSManager.reperibilita, ByVal malattia As Global.MedirLibrary.SARBrokerINPSManager.malattia)
             MyBase.New
             Me.medico = medico
             Me.lavoratore = lavoratore
@@ -274,12 +274,12 @@ Namespace SARBrokerINPSManager
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=0), _
          Global.System.Xml.Serialization.XmlArrayAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified), _
          Global.System.Xml.Serialization.XmlArrayItemAttribute("info", Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=false)> _
-        Public ricevutaVarie() As MedirLibrary.SARBrokerINPSManager.varie
+        Public ricevutaVarie() As Global.MedirLibrary.SARBrokerINPSManager.varie
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=1), _
          Global.System.Xml.Serialization.XmlArrayAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified), _
          Global.System.Xml.Serialization.XmlArrayItemAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=false)> _
-        Public ricevutaInfo() As MedirLibrary.SARBrokerINPSManager.info
+        Public ricevutaInfo() As Global.MedirLibrary.SARBrokerINPSManager.info
         
         ''' <summary>
         ''' These are the errors of a rejected request. IsNullable false means an item element never
@@ -288,17 +288,17 @@ Namespace SARBrokerINPSManager
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=2), _
          Global.System.Xml.Serialization.XmlArrayAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified), _
          Global.System.Xml.Serialization.XmlArrayItemAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=false)> _
-        Public ricevutaNonOk() As MedirLibrary.SARBrokerINPSManager.errore
+        Public ricevutaNonOk() As Global.MedirLibrary.SARBrokerINPSManager.errore
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=3), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public ricevutaOkInvioMalattia As MedirLibrary.SARBrokerINPSManager.ricevutaOkInvioMalattia
+        Public ricevutaOkInvioMalattia As Global.MedirLibrary.SARBrokerINPSManager.ricevutaOkInvioMalattia
         
         Public Sub New()
             MyBase.New
         End Sub
         
-        Public Sub New(ByVal ricevutaVarie() As MedirLibrary.SARBrokerINPSManager.varie, ByVal ricevutaInfo() As MedirLibrary.SARBrokerINPSManager.info, ByVal ricevutaNonOk() As MedirLibrary.SARBrokerINPSManager.errore, ByVal ricevutaOkInvioMalattia As MedirLibrary.SARBrokerINPSManager.ricevutaOkInvioMalattia)
+        Public Sub New(ByVal ricevutaVarie() As Global.MedirLibrary.SARBrokerINPSManager.varie, ByVal ricevutaInfo() As Global.MedirLibrary.SARBrokerINPSManager.info, ByVal ricevutaNonOk() As Global.MedirLibrary.SARBrokerINPSManager.errore, ByVal ricevutaOkInvioMalattia As Global.MedirLibrary.SARBrokerINPSManager.ricevutaOkInvioMalattia)
             MyBase.New
             Me.ricevutaVarie = ricevutaVarie
             Me.ricevutaInfo = ricevutaInfo
@@ -319,11 +319,11 @@ Namespace SARBrokerINPSManager
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=0), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public medico As MedirLibrary.SARBrokerINPSManager.redattore
+        Public medico As Global.MedirLibrary.SARBrokerINPSManager.redattore
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=1), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public lavoratore As MedirLibrary.SARBrokerINPSManager.lavoratore
+        Public lavoratore As Global.MedirLibrary.SARBrokerINPSManager.lavoratore
         
         ''' <summary>
         ''' This is a plain string passed through unchecked. An empty or Nothing value still goes to
@@ -337,7 +337,7 @@ Namespace SARBrokerINPSManager
             MyBase.New
         End Sub
         
-        Public Sub New(ByVal medico As MedirLibrary.SARBrokerINPSManager.redattore, ByVal lavoratore As MedirLibrary.SARBrokerINPSManager.lavoratore, ByVal idCertificato As String)
+        Public Sub New(ByVal medico As Global.MedirLibrary.SARBrokerINPSManager.redattore, ByVal lavoratore As Global.MedirLibrary.SARBrokerINPSManager.lavoratore, ByVal idCertificato As String)
             MyBase.New
             Me.medico = medico
             Me.lavoratore = lavoratore
@@ -354,17 +354,17 @@ Namespace SARBrokerINPSManager
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=0), _
          Global.System.Xml.Serialization.XmlArrayAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified), _
          Global.System.Xml.Serialization.XmlArrayItemAttribute("info", Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=false)> _
-        Public ricevutaVarie() As MedirLibrary.SARBrokerINPSManager.varie
+        Public ricevutaVarie() As Global.MedirLibrary.SARBrokerINPSManager.varie
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=1), _
          Global.System.Xml.Serialization.XmlArrayAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified), _
          Global.System.Xml.Serialization.XmlArrayItemAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=false)> _
-        Public ricevutaInfo() As MedirLibrary.SARBrokerINPSManager.info
+        Public ricevutaInfo() As Global.MedirLibrary.SARBrokerINPSManager.info
         
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=2), _
          Global.System.Xml.Serialization.XmlArrayAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified), _
          Global.System.Xml.Serialization.XmlArrayItemAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=false)> _
-        Public ricevutaNonOk() As MedirLibrary.SARBrokerINPSManager.errore
+        Public ricevutaNonOk() As Global.MedirLibrary.SARBrokerINPSManager.errore
         
         ''' <summary>
         ''' The element takes the field name ricevutaOkAnnullamentoMalattia, while the type is
@@ -372,13 +372,13 @@ Namespace SARBrokerINPSManager
         ''' </summary>
         <Global.System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="urn:medir:gateway:sarBroker:inps:types:1.0", Order:=3), _
          Global.System.Xml.Serialization.XmlElementAttribute(Form:=Global.System.Xml.Schema.XmlSchemaForm.Unqualified)> _
-        Public ricevutaOkAnnullamentoMalattia As MedirLibrary.SARBrokerINPSManager.ricevutaOkAnnullamento
+        Public ricevutaOkAnnullamentoMalattia As Global.MedirLibrary.SARBrokerINPSManager.ricevutaOkAnnullamento
         
         Public Sub New()
             MyBase.New
         End Sub
         
-        Public Sub New(ByVal ricevutaVarie() As MedirLibrary.SARBrokerINPSManager.varie, ByVal ricevutaInfo() As MedirLibrary.SARBrokerINPSManager.info, ByVal ricevutaNonOk() As MedirLibrary.SARBrokerINPSManager.errore, ByVal ricevutaOkAnnullamentoMalattia As MedirLibrary.SARBrokerINPSManager.ricevutaOkAnnullamento)
+        Public Sub New(ByVal ricevutaVarie() As Global.MedirLibrary.SARBrokerINPSManager.varie, ByVal ricevutaInfo() As Global.MedirLibrary.SARBrokerINPSManager.info, ByVal ricevutaNonOk() As Global.MedirLibrary.SARBrokerINPSManager.errore, ByVal ricevutaOkAnnullamentoMalattia As Global.MedirLibrary.SARBrokerINPSManager.ricevutaOkAnnullamento)
             MyBase.New
             Me.ricevutaVarie = ricevutaVarie
             Me.ricevutaInfo = ricevutaInfo
@@ -394,8 +394,8 @@ Namespace SARBrokerINPSManager
     <Global.System.Diagnostics.DebuggerStepThroughAttribute(),  _
      Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0")>  _
     Public Class SARBrokerINPSPortTypeClient
-        Inherits Global.System.ServiceModel.ClientBase(Of MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType)
-        Implements MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType
+        Inherits Global.System.ServiceModel.ClientBase(Of Global.MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType)
+        Implements Global.MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType
         
         ''' <summary>
         ''' This reads the single endpoint configured for SARBrokerINPSPortType. It throws if the
@@ -429,7 +429,7 @@ Namespace SARBrokerINPSManager
         End Sub
         
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function InviaMalattia(ByVal request As MedirLibrary.SARBrokerINPSManager.InviaMalattiaRequest) As MedirLibrary.SARBrokerINPSManager.InviaMalattiaResponse Implements MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType.InviaMalattia
+        Public Function InviaMalattia(ByVal request As Global.MedirLibrary.SARBrokerINPSManager.InviaMalattiaRequest) As Global.MedirLibrary.SARBrokerINPSManager.InviaMalattiaResponse Implements Global.MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType.InviaMalattia
             ' Gateway faults and transport failures surface here as exceptions, not as a response.
             Return MyBase.Channel.InviaMalattia(request)
         End Function
@@ -438,8 +438,8 @@ Namespace SARBrokerINPSManager
         ''' This overload builds the request and returns ricevutaVarie. The other three response
         ''' parts come back through the ByRef arguments.
         ''' </summary>
-        Public Function InviaMalattia(ByVal medico As MedirLibrary.SARBrokerINPSManager.redattore, ByVal lavoratore As MedirLibrary.SARBrokerINPSManager.lavoratore, ByVal residenza As MedirLibrary.SARBrokerINPSManager.indirizzo, ByVal reperibilita As MedirLibrary.SARBrokerINPSManager.reperibilita, ByVal malattia As MedirLibrary.SARBrokerINPSManager.malattia, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaInfo() As MedirLibrary.SARBrokerINPSManager.info, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaNonOk() As MedirLibrary.SARBrokerINPSManager.errore, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaOkInvioMalattia As MedirLibrary.SARBrokerINPSManager.ricevutaOkInvioMalattia) As MedirLibrary.SARBrokerINPSManager.varie()
-            Dim inValue As MedirLibrary.SARBrokerINPSManager.InviaMalattiaRequest = New MedirLibrary.SARBrokerINPSManager.InviaMalattiaRequest()
+        Public Function InviaMalattia(ByVal medico As Global.MedirLibrary.SARBrokerINPSManager.redattore, ByVal lavoratore As Global.MedirLibrary.SARBrokerINPSManager.lavoratore, ByVal residenza As Global.MedirLibrary.SARBrokerINPSManager.indirizzo, ByVal reperibilita As Global.MedirLibrary.SARBrokerINPSManager.reperibilita, ByVal malattia As Global.MedirLibrary.SARBrokerINPSManager.malattia, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaInfo() As Global.MedirLibrary.SARBrokerINPSManager.info, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaNonOk() As Global.MedirLibrary.SARBrokerINPSManager.errore, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaOkInvioMalattia As Global.MedirLibrary.SARBrokerINPSManager.ricevutaOkInvioMalattia) As Global.MedirLibrary.SARBrokerINPSManager.varie()
+            Dim inValue As Global.MedirLibrary.SARBrokerINPSManager.InviaMalattiaRequest = New Global.MedirLibrary.SARBrokerINPSManager.InviaMalattiaRequest()
             inValue.medico = medico
             inValue.lavoratore = lavoratore
             inValue.residenza = residenza
@@ -447,7 +447,7 @@ Namespace SARBrokerINPSManager
             inValue.malattia = malattia
             ' If this call throws, the ByRef arguments keep their previous values, because they
             ' are assigned only after it returns.
-            Dim retVal As MedirLibrary.SARBrokerINPSManager.InviaMalattiaResponse = CType(Me,MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType).InviaMalattia(inValue)
+            Dim retVal As Global.MedirLibrary.SARBrokerINPSManager.InviaMalattiaResponse = CType(Me,Global.MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType).InviaMalattia(inValue)
             ricevutaInfo = retVal.ricevutaInfo
             ricevutaNonOk = retVal.ricevutaNonOk
             ricevutaOkInvioMalattia = retVal.ricevutaOkInvioMalattia
@@ -456,7 +456,7 @@ Namespace SARBrokerINPSManager
         End Function
         
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Public Function AnnullaMalattia(ByVal request As MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaRequest) As MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaResponse Implements MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType.AnnullaMalattia
+        Public Function AnnullaMalattia(ByVal request As Global.MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaRequest) As Global.MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaResponse Implements Global.MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType.AnnullaMalattia
             Return MyBase.Channel.AnnullaMalattia(request)
         End Function
         
@@ -464,13 +464,13 @@ Namespace SARBrokerINPSManager
         ''' This mirrors the send overload. It returns ricevutaVarie and passes the cancel receipt
         ''' and errors out through the ByRef arguments.
         ''' </summary>
-        Public Function AnnullaMalattia(ByVal medico As MedirLibrary.SARBrokerINPSManager.redattore, ByVal lavoratore As MedirLibrary.SARBrokerINPSManager.lavoratore, ByVal idCertificato As String, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaInfo() As MedirLibrary.SARBrokerINPSManager.info, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaNonOk() As MedirLibrary.SARBrokerINPSManager.errore, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaOkAnnullamentoMalattia As MedirLibrary.SARBrokerINPSManager.ricevutaOkAnnullamento) As MedirLibrary.SARBrokerINPSManager.varie()
-            Dim inValue As MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaRequest = New MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaRequest()
+        Public Function AnnullaMalattia(ByVal medico As Global.MedirLibrary.SARBrokerINPSManager.redattore, ByVal lavoratore As Global.MedirLibrary.SARBrokerINPSManager.lavoratore, ByVal idCertificato As String, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaInfo() As Global.MedirLibrary.SARBrokerINPSManager.info, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaNonOk() As Global.MedirLibrary.SARBrokerINPSManager.errore, <Global.System.Runtime.InteropServices.OutAttribute()> ByRef ricevutaOkAnnullamentoMalattia As Global.MedirLibrary.SARBrokerINPSManager.ricevutaOkAnnullamento) As Global.MedirLibrary.SARBrokerINPSManager.varie()
+            Dim inValue As Global.MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaRequest = New Global.MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaRequest()
             inValue.medico = medico
             inValue.lavoratore = lavoratore
             inValue.idCertificato = idCertificato
             ' If this call throws, the ByRef arguments keep the values they had before.
-            Dim retVal As MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaResponse = CType(Me,MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType).AnnullaMalattia(inValue)
+            Dim retVal As Global.MedirLibrary.SARBrokerINPSManager.AnnullaMalattiaResponse = CType(Me,Global.MedirLibrary.SARBrokerINPSManager.SARBrokerINPSPortType).AnnullaMalattia(inValue)
             ricevutaInfo = retVal.ricevutaInfo
             ricevutaNonOk = retVal.ricevutaNonOk
             ricevutaOkAnnullamentoMalattia = retVal.ricevutaOkAnnullamentoMalattia
