@@ -16,6 +16,10 @@ Namespace NotificationBroker
          System.ServiceModel.OperationContractAttribute(ProtectionLevel:=System.Net.Security.ProtectionLevel.EncryptAndSign, Action:="urn:medir:gateway:notificationbroker:service:1.0:GetNotifications", ReplyAction:="*")>  _
         Function GetNotifications(ByVal notificationRequest As NotificationRequest) As NotificationResponse
     End Interface
+
+    Friend Interface INotificationBrokerChannel
+        Inherits INotificationBroker, System.ServiceModel.IClientChannel
+    End Interface
     
     <System.Runtime.Serialization.DataContractAttribute(Name:="NotificationMessageStatus", [Namespace]:="urn:medir:business:notificationbroker:service:1.0"),  _
      System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")>  _
