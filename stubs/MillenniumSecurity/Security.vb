@@ -1,6 +1,7 @@
 ' Stand-in for the Millennium.Security smart-card library (a device: the card reader). The card is a
 ' PKCS#12 file whose path is in the environment variable SMARTCARD_CERTIFICATE and whose password is
-' the card's PIN; with no such file there is no reader. It shows no dialog.
+' the card's PIN; with no such file there is no reader. It shows no dialog: the PIN that the reader
+' would ask for when the key is used is read from SMARTCARD_PIN.
 Imports System.Security.Cryptography
 Imports System.Security.Cryptography.X509Certificates
 
@@ -20,24 +21,19 @@ Namespace Millennium.Security
     End Class
 
     Public Class X509Certificate2Extension
-        ' Unlocks the card's private key of the certificate with the PIN; a wrong PIN is refused.
+        ' Gives the card's PIN for the certificate's key; a wrong PIN is refused.
         Public Shared Sub SetPinForPrivateKey(ByVal cert As X509Certificate2, ByVal pin As String)
-            Try
-                Dim card As New X509Certificate2(SmartcardLibrary.SmartcardManager.CardFile, pin, X509KeyStorageFlags.Exportable)
-                If card.Thumbprint <> cert.Thumbprint Then Throw New CryptographicException("Certificato non presente sulla carta")
-            Catch ex As CryptographicException
-                Throw New PinException("Pin errato", ex)
-            End Try
+            If pin <> Environment.GetEnvironmentVariable("SMARTCARD_PIN") Then Throw New PinException("Pin errato", New CryptographicException("Pin errato"))
         End Sub
     End Class
 
     Public Class CertificateManager
         Public Shared PersonalCertStore As New Dictionary(Of String, X509Certificate2)
 
-        ' The certificate of the card in the reader (the PIN is not needed to read it).
+        ' The certificate of the card in the reader, with its key.
         Public Shared Function GetCertificateWithGui(ByVal tipo As enTipoCertificato) As X509Certificate2
             If SmartcardLibrary.SmartcardManager.GetManager().ListReaders.Count = 0 Then Return Nothing
-            Return New X509Certificate2(X509Certificate2.CreateFromCertFile(SmartcardLibrary.SmartcardManager.CardFile))
+            Return New X509Certificate2(SmartcardLibrary.SmartcardManager.CardFile, Environment.GetEnvironmentVariable("SMARTCARD_PIN"), X509KeyStorageFlags.Exportable)
         End Function
     End Class
 
