@@ -1,0 +1,59 @@
+Imports System.Security.Cryptography.Xml
+Imports System.Xml
+Imports MedirLibrary.MedirLibrary
+
+' IntegrazioneMedirCom as its COM client uses it, with the smart-card stand-in holding signer.pfx (PIN "test").
+Public Class MedirTests
+    Private ReadOnly infoPath As String = Path.Combine(Path.GetTempPath(), "medir-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(infoPath)
+        Environment.SetEnvironmentVariable("SMARTCARD_CERTIFICATE", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "signer.pfx"))
+        Environment.SetEnvironmentVariable("SMARTCARD_PIN", "test")
+    End Sub
+
+    Private Function Initialized(ByVal pin As String) As IntegrazioneMedirCom
+        Dim medir As New IntegrazioneMedirCom()
+        medir.defaultCertPin = pin
+        medir.Initialize(infoPath, "RSSMRA70A01H501S", True)
+        Return medir
+    End Function
+
+    <Fact>
+    Public Sub InitializeFindsTheCardCertificatesAndTheServicesConfiguration()
+        Dim medir = Initialized("test")
+        Assert.True(String.IsNullOrEmpty(medir.GetErrors()))
+        Assert.True(medir.SmartCardReady)
+    End Sub
+
+    <Fact>
+    Public Sub InitializeReportsAWrongPinOrAMissingReader()
+        Assert.Contains("Pin errato", Initialized("0000").GetErrors())
+        Environment.SetEnvironmentVariable("SMARTCARD_CERTIFICATE", Nothing)
+        Dim medir = Initialized("test")
+        Assert.False(medir.SmartCardReady)
+        Assert.Contains("Lettore di Smart Card assente", medir.GetErrors())
+    End Sub
+
+    <Fact>
+    Public Sub GeneraIUPAndFormatCDA2()
+        Assert.False(String.IsNullOrEmpty(New IntegrazioneMedirCom().GeneraIUP("12345")))
+        Dim xsl = Path.Combine(infoPath, "cda.xsl")
+        File.WriteAllText(xsl, "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/"">Referto: <xsl:value-of select=""/doc/title""/></xsl:template></xsl:stylesheet>")
+        Assert.Contains("<body>Referto: Visita</body>", New IntegrazioneMedirCom().FormatCDA2("<doc><title>Visita</title></doc>", xsl))
+    End Sub
+
+    <Fact>
+    Public Sub FirmaDocumentoSignsTheDocumentWithTheCardCertificate()
+        Dim medir = Initialized("test")
+        Dim source = Path.Combine(infoPath, "ricetta.xml"), signed = Path.Combine(infoPath, "firmata.xml")
+        File.WriteAllText(source, "<ClinicalDocument><legalAuthenticator><assignedEntity/></legalAuthenticator></ClinicalDocument>")
+        Assert.NotNull(medir.FirmaDocumento(source, signed, "RSSMRA70A01H501S", "12345"))
+        Dim doc As New XmlDocument With {.PreserveWhitespace = True}
+        doc.Load(signed)
+        Dim signer As New SignedXml(doc)
+        signer.LoadXml(CType(doc.GetElementsByTagName("Signature", SignedXml.XmlDsigNamespaceUrl)(0), XmlElement))
+        Assert.True(signer.CheckSignature())
+        Assert.Equal("S", doc.SelectSingleNode("//legalAuthenticator/signatureCode/@code").Value)
+    End Sub
+End Class
