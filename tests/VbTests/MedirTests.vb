@@ -55,5 +55,29 @@ Public Class MedirTests
         signer.LoadXml(CType(doc.GetElementsByTagName("Signature", SignedXml.XmlDsigNamespaceUrl)(0), XmlElement))
         Assert.True(signer.CheckSignature())
         Assert.Equal("S", doc.SelectSingleNode("//legalAuthenticator/signatureCode/@code").Value)
+
+        File.WriteAllText(source, "<Assunzione><MedicalRequestor/></Assunzione>")
+        Assert.NotNull(medir.FirmaAssunzione(source, signed, "RSSMRA70A01H501S", "12345"))
+        doc.Load(signed)
+        Assert.Equal("MedicalRequestor", doc.GetElementsByTagName("Signature", SignedXml.XmlDsigNamespaceUrl)(0).ParentNode.Name)
+    End Sub
+
+    <Fact>
+    Public Sub InitializeAsksThePinInItsFormAndKeepsIt()
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each form As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
+                                       If form.Visible AndAlso TypeOf form Is MedirLibrary.frmPinSoSePe Then
+                                           timer.Stop()
+                                           form.Controls.Find("txt_PinBpx", True)(0).Text = "test"
+                                           CType(form.Controls.Find("cmdOk", True)(0), System.Windows.Forms.Button).PerformClick()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Dim medir = Initialized("")
+        Assert.True(String.IsNullOrEmpty(medir.GetErrors()))
+        Assert.True(medir.SmartCardReady)
+        Assert.Equal("test", File.ReadAllText(Path.Combine(infoPath, "RSSMRA70A01H501S_authCert_pin")))
     End Sub
 End Class
