@@ -1,13 +1,13 @@
 ''' <summary>
 ''' Example client: creates the COM classes by ProgId and calls their jobs against a gateway
 ''' (the stand-in server), printing what each call returns.
-''' Usage: Example.exe gatewayUrl user password documentFile patientCodiceFiscale
+''' Usage: Example.exe gatewayUrl user password documentFile patientCodiceFiscale cardPin cdaFile xslFile
 ''' </summary>
 Module Client
 
     ''' <summary>As COM's CreateObject, without COM: the class of the program whose full name is the ProgId.</summary>
     Function CreateObject(progId As String) As Object
-        Dim assemblies = {GetType(MTX1V1.Info).Assembly, GetType(Eu.Teltaza.X1V1GatewayWrp.WrpX1V1XDSbManager).Assembly}
+        Dim assemblies = {GetType(MTX1V1.Info).Assembly, GetType(Eu.Teltaza.X1V1GatewayWrp.WrpX1V1XDSbManager).Assembly, GetType(MedirLibrary.MedirLibrary.IntegrazioneMedirCom).Assembly}
         Return Activator.CreateInstance(assemblies.Select(Function(a) a.GetType(progId)).First(Function(t) t IsNot Nothing))
     End Function
 
@@ -40,6 +40,20 @@ Module Client
         filter.XDSDocumentEntryUniqueId = id
         Show("WrpX1V1XDSbManager.GetDocumentXDSbDocumentMetadata", manager.GetDocumentXDSbDocumentMetadata(filter)?.DocumentUniqueId, manager.LastErrorXDSb)
         Show("getDocumenti_registry (wrong password)", info.getDocumenti_registry(url, url, user, "wrong", patient, "", "", "", ""), info.LastError)
+
+        Dim cardPin = args(5), cda = args(6), xsl = args(7), doctor = "RSSMRA70A01H501S"
+        Dim medir = CreateObject("MedirLibrary.MedirLibrary.IntegrazioneMedirCom")
+        medir.defaultCertPin = cardPin
+        medir.Initialize(IO.Path.GetTempPath(), doctor, True)
+        Show("Initialize", medir.SmartCardReady, medir.GetErrors())
+        Show("GeneraIUP", medir.GeneraIUP("12345"), medir.GetErrors())
+        Show("FormatCDA2", medir.FormatCDA2(IO.File.ReadAllText(cda), xsl), medir.GetErrors())
+        Show("FirmaDocumento", medir.FirmaDocumento(cda, cda & ".firmato.xml", doctor, "12345"), medir.GetErrors())
+        Try
+            Show("GetCodiceRegionaleMedico", medir.GetCodiceRegionaleMedico(doctor), medir.GetErrors())
+        Catch ex As Exception
+            Show("GetCodiceRegionaleMedico", ex.Message, medir.GetErrors())
+        End Try
     End Sub
 
 End Module
