@@ -37,7 +37,7 @@ Public Class MedirTests
 
     <Fact>
     Public Sub GeneraIUPAndFormatCDA2()
-        Assert.False(String.IsNullOrEmpty(New IntegrazioneMedirCom().GeneraIUP("12345")))
+        Assert.StartsWith("11114ko", New IntegrazioneMedirCom().GeneraIUP("12345"))
         Dim xsl = Path.Combine(infoPath, "cda.xsl")
         File.WriteAllText(xsl, "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/"">Referto: <xsl:value-of select=""/doc/title""/></xsl:template></xsl:stylesheet>")
         Assert.Contains("<body>Referto: Visita</body>", New IntegrazioneMedirCom().FormatCDA2("<doc><title>Visita</title></doc>", xsl))
