@@ -80,4 +80,23 @@ Public Class MedirTests
         Assert.True(medir.SmartCardReady)
         Assert.Equal("test", File.ReadAllText(Path.Combine(infoPath, "RSSMRA70A01H501S_authCert_pin")))
     End Sub
+
+    <Fact>
+    Public Sub FirmaDocumentoBlackBoxStopsAtTheLicenceRefusal()
+        Dim medir = Initialized("test")
+        Dim source = Path.Combine(infoPath, "ricetta.xml"), signed = Path.Combine(infoPath, "firmata.xml")
+        File.WriteAllText(source, "<ClinicalDocument><legalAuthenticator><assignedEntity/></legalAuthenticator></ClinicalDocument>")
+        Dim shown = 0
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each form As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
+                                       If form.Visible Then shown += 1 : form.Close()
+                                   Next
+                               End Sub
+        timer.Start()
+        Assert.Null(medir.FirmaDocumentoBlackBox(source, signed, "RSSMRA70A01H501S", "12345"))
+        timer.Stop()
+        Assert.Equal(1, shown)
+        Assert.False(File.Exists(signed))
+    End Sub
 End Class
