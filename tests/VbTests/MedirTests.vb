@@ -4,7 +4,9 @@ Imports MedirLibrary.MedirLibrary
 
 ' IntegrazioneMedirCom as its COM client uses it, with the smart-card stand-in holding signer.pfx (PIN "test").
 Public Class MedirTests
+    Private Const Ricetta As String = "<ClinicalDocument><legalAuthenticator><assignedEntity/></legalAuthenticator></ClinicalDocument>"
     Private ReadOnly infoPath As String = Path.Combine(Path.GetTempPath(), "medir-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly source As String = Path.Combine(infoPath, "ricetta.xml"), signed As String = Path.Combine(infoPath, "firmata.xml")
 
     Public Sub New()
         Directory.CreateDirectory(infoPath)
@@ -17,6 +19,18 @@ Public Class MedirTests
         medir.defaultCertPin = pin
         medir.Initialize(infoPath, "RSSMRA70A01H501S", True)
         Return medir
+    End Function
+
+    ' Answers, while the job runs, each form that it shows (the job's modal loop runs the timer).
+    Private Function AnswerForms(ByVal answer As Action(Of System.Windows.Forms.Form)) As System.Windows.Forms.Timer
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
+                                       If form.Visible Then answer(form)
+                                   Next
+                               End Sub
+        timer.Start()
+        Return timer
     End Function
 
     <Fact>
@@ -46,8 +60,7 @@ Public Class MedirTests
     <Fact>
     Public Sub FirmaDocumentoSignsTheDocumentWithTheCardCertificate()
         Dim medir = Initialized("test")
-        Dim source = Path.Combine(infoPath, "ricetta.xml"), signed = Path.Combine(infoPath, "firmata.xml")
-        File.WriteAllText(source, "<ClinicalDocument><legalAuthenticator><assignedEntity/></legalAuthenticator></ClinicalDocument>")
+        File.WriteAllText(source, Ricetta)
         Assert.NotNull(medir.FirmaDocumento(source, signed, "RSSMRA70A01H501S", "12345"))
         Dim doc As New XmlDocument With {.PreserveWhitespace = True}
         doc.Load(signed)
@@ -64,18 +77,14 @@ Public Class MedirTests
 
     <Fact>
     Public Sub InitializeAsksThePinInItsFormAndKeepsIt()
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   For Each form As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
-                                       If form.Visible AndAlso TypeOf form Is MedirLibrary.frmPinSoSePe Then
-                                           timer.Stop()
-                                           form.Controls.Find("txt_PinBpx", True)(0).Text = "test"
-                                           CType(form.Controls.Find("cmdOk", True)(0), System.Windows.Forms.Button).PerformClick()
-                                       End If
-                                   Next
-                               End Sub
-        timer.Start()
+        Dim timer = AnswerForms(Sub(form)
+                                    If TypeOf form Is MedirLibrary.frmPinSoSePe Then
+                                        form.Controls.Find("txt_PinBpx", True)(0).Text = "test"
+                                        CType(form.Controls.Find("cmdOk", True)(0), System.Windows.Forms.Button).PerformClick()
+                                    End If
+                                End Sub)
         Dim medir = Initialized("")
+        timer.Stop()
         Assert.True(String.IsNullOrEmpty(medir.GetErrors()))
         Assert.True(medir.SmartCardReady)
         Assert.Equal("test", File.ReadAllText(Path.Combine(infoPath, "RSSMRA70A01H501S_authCert_pin")))
@@ -84,16 +93,12 @@ Public Class MedirTests
     <Fact>
     Public Sub FirmaDocumentoBlackBoxStopsAtTheLicenceRefusal()
         Dim medir = Initialized("test")
-        Dim source = Path.Combine(infoPath, "ricetta.xml"), signed = Path.Combine(infoPath, "firmata.xml")
-        File.WriteAllText(source, "<ClinicalDocument><legalAuthenticator><assignedEntity/></legalAuthenticator></ClinicalDocument>")
+        File.WriteAllText(source, Ricetta)
         Dim shown = 0
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   For Each form As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
-                                       If form.Visible Then shown += 1 : form.Close()
-                                   Next
-                               End Sub
-        timer.Start()
+        Dim timer = AnswerForms(Sub(form)
+                                    shown += 1
+                                    form.Close()
+                                End Sub)
         Assert.Null(medir.FirmaDocumentoBlackBox(source, signed, "RSSMRA70A01H501S", "12345"))
         timer.Stop()
         Assert.Equal(1, shown)
