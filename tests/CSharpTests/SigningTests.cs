@@ -34,6 +34,18 @@ public class SigningTests
     }
 
     [Fact]
+    public void SignFileSignsTheFilesDocument()
+    {
+        var cert = TestCertificate();
+        string path = System.IO.Path.GetTempFileName();
+        System.IO.File.WriteAllText(path, Cda);
+        string signed = RalnoVan.Signature.SignFile(path, cert);
+        Assert.True(Verifies(signed, cert));
+        Assert.False(Verifies(signed.Replace("extension=\"42\"", "extension=\"43\""), cert));
+        Assert.Throws<System.IO.FileNotFoundException>(() => RalnoVan.Signature.SignFile(path + ".missing", cert));
+    }
+
+    [Fact]
     public void SignStringFillsTheSignatureTemplateInPlace()
     {
         var cert = TestCertificate();
