@@ -198,9 +198,13 @@ Namespace Eu.Teltaza.X1V1Gateway
             ProvideAndRegisterDocumentSet_S(documentSet, relation, relatedExtrinsicObject, useObsoleteRelationNamespace)
         End Sub
 
-        ''' <summary>Returns the unique ids of the registered documents, joined by ";".</summary>
+        ''' <summary>Gives each entry the ids that the registry and repository gave it; returns their unique ids, joined by ";".</summary>
         Public Function ProvideAndRegisterDocumentSet_S(documentSet As XDSbDocumentSet, relation As XDSbAssociationType, relatedExtrinsicObject As String, useObsoleteRelationNamespace As Boolean) As String
-            Return Invoke(WebServiceEndpoint, "ProvideAndRegisterDocumentSet", documentSet, relation, relatedExtrinsicObject)
+            Dim registered As List(Of XDSbDocumentMetadata) = Invoke(WebServiceEndpoint, "ProvideAndRegisterDocumentSet", documentSet, relation, relatedExtrinsicObject)
+            For i = 0 To registered.Count - 1
+                documentSet.DocumentEntries(i).Metadata = registered(i)
+            Next
+            Return String.Join(";", registered.Select(Function(d) d.XDSDocumentEntryUniqueId))
         End Function
     End Class
 

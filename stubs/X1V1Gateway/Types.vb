@@ -195,7 +195,6 @@ Namespace Eu.Teltaza.X1V1Gateway
 
     Public Class XDSbDocumentMetadata
         Public Property XDSDocumentEntryUniqueId As String
-        Public Property EntryUUID As String
         Public Property RepositoryUniqueId As String
         Public Property Status As XDSbStatus = XDSbStatus.Approved
         Public Property creationTime As Date

@@ -39,9 +39,8 @@ Namespace Eu.Teltaza.X1V1Gateway
         Public Shared Sub Main(args As String())
             Dim server As New GatewayServer(If(args.Length > 0, CInt(args(0)), 8089), args.Skip(1).ToArray())
             server.Start()
-            Console.WriteLine("X1V1 gateway stand-in on " & server.BaseUrl & " - Enter to stop")
-            Console.ReadLine()
-            server.Stop()
+            Console.WriteLine("X1V1 gateway stand-in on " & server.BaseUrl & " - serving until it is ended")
+            Threading.Thread.Sleep(Threading.Timeout.Infinite)
         End Sub
 
         Public Sub Start()
@@ -167,7 +166,7 @@ Namespace Eu.Teltaza.X1V1Gateway
                     Store(entry, doc.LogicalId, doc.Version + 1)
                     Return Nothing
                 Case "StatusUpdateDocumentSet"
-                    Dim doc = _documents.FirstOrDefault(Function(d) (d.XDSDocumentEntryUniqueId = args(1) OrElse d.EntryUUID = args(1)) AndAlso d.Status = args(2))
+                    Dim doc = _documents.FirstOrDefault(Function(d) (d.XDSDocumentEntryUniqueId = args(1) OrElse d.extrinsicObjectId = args(1)) AndAlso d.Status = args(2))
                     If doc Is Nothing Then Throw Failure("Document " & args(1) & " with status " & CType(args(2), XDSbStatus).ToString() & " not found")
                     doc.Status = args(3)
                     Return Nothing
@@ -217,6 +216,7 @@ Namespace Eu.Teltaza.X1V1Gateway
                 (doc.patientId.ID <> pid.ID OrElse doc.patientId.AuthorityDomainId <> pid.AuthorityDomainId) Then Return False
             If doc.Status <> filter.XDSDocumentEntryStatus Then Return False
             If Not String.IsNullOrEmpty(filter.XDSDocumentEntryUniqueId) AndAlso doc.XDSDocumentEntryUniqueId <> filter.XDSDocumentEntryUniqueId Then Return False
+            If Not String.IsNullOrEmpty(filter.XDSDocumentEntryEntryUUID) AndAlso doc.extrinsicObjectId <> filter.XDSDocumentEntryEntryUUID Then Return False
             If filter.XDSDocumentEntryCreationTimeFrom <> Date.MinValue AndAlso doc.creationTime < filter.XDSDocumentEntryCreationTimeFrom Then Return False
             If filter.XDSDocumentEntryCreationTimeTo <> Date.MinValue AndAlso doc.creationTime >= filter.XDSDocumentEntryCreationTimeTo.AddDays(1) Then Return False
             If Not InList(filter.XDSDocumentEntryTypeCode, doc, "typeCode") Then Return False
@@ -239,7 +239,7 @@ Namespace Eu.Teltaza.X1V1Gateway
         End Function
 
         Private Function Find(id As String) As XDSbDocument
-            Return _documents.LastOrDefault(Function(d) d.XDSDocumentEntryUniqueId = id OrElse d.EntryUUID = id)
+            Return _documents.LastOrDefault(Function(d) d.XDSDocumentEntryUniqueId = id OrElse d.extrinsicObjectId = id)
         End Function
 
         Private Function Associations(uniqueId As String) As XDSbAssociations
@@ -254,16 +254,16 @@ Namespace Eu.Teltaza.X1V1Gateway
         End Function
 
         Private Sub Store(doc As XDSbDocument, logicalId As String, version As Integer)
-            doc.EntryUUID = "urn:uuid:" & Guid.NewGuid().ToString()
-            doc.LogicalId = If(logicalId, doc.EntryUUID)
+            doc.extrinsicObjectId = "urn:uuid:" & Guid.NewGuid().ToString()
+            doc.LogicalId = If(logicalId, doc.extrinsicObjectId)
             doc.Version = version
             doc.RepositoryUniqueId = RepositoryUniqueId
             doc.Status = XDSbStatus.Approved
             _documents.Add(doc)
         End Sub
 
-        ''' <summary>Relation Replace deprecates the related document and records the association.</summary>
-        Private Function Register(documentSet As XDSbDocumentSet, relation As XDSbAssociationType, related As String) As String
+        ''' <summary>Relation Replace deprecates the related document and records the association. Returns the registered entries with their ids.</summary>
+        Private Function Register(documentSet As XDSbDocumentSet, relation As XDSbAssociationType, related As String) As List(Of XDSbDocumentMetadata)
             Dim target = If(String.IsNullOrEmpty(related), Nothing, Find(related))
             If relation = XDSbAssociationType.Replace AndAlso target Is Nothing Then Throw Failure("Related document " & related & " not found")
             For Each doc In documentSet.DocumentEntries
@@ -279,7 +279,7 @@ Namespace Eu.Teltaza.X1V1Gateway
                     _associations.Add({"RPLC", doc.XDSDocumentEntryUniqueId, target.XDSDocumentEntryUniqueId})
                 End If
             Next
-            Return String.Join(";", documentSet.DocumentEntries.Select(Function(d) d.XDSDocumentEntryUniqueId))
+            Return documentSet.DocumentEntries.Select(AddressOf Metadata).ToList()
         End Function
 
         ''' <summary>The master patient index.</summary>

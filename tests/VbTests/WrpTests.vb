@@ -59,11 +59,20 @@ Public Class WrpTests
         Dim doc = manager.RetrieveDocumentSet("7.1", "2.16.840.1.113883.2.9.2.100.4.5")
         Assert.Equal("primo", Text.Encoding.UTF8.GetString(doc.GetFileByteStream()))
 
-        manager.ProvideAndRegisterDocumentSet(DocumentSet("PZNTST80A01H501A", "7.2", "secondo"), WrpXDSbAssociationType.RPLC, "7.1")
+        Dim replacement = DocumentSet("PZNTST80A01H501A", "7.2", "secondo")
+        manager.ProvideAndRegisterDocumentSet(replacement, WrpXDSbAssociationType.RPLC, "7.1")
         Assert.Single(manager.FindDocuments(PatientFilter("PZNTST80A01H501A")))
         Dim filter = PatientFilter("PZNTST80A01H501A")
         Assert.Equal("7.2", manager.GetDocumentXDSbDocumentMetadata(filter).DocumentUniqueId)
         Assert.Equal("7.1", manager.GetDocumentAssociations(filter).Replaces)
+
+        Dim entry = replacement.DocumentEntries(0)
+        Assert.Equal(manager.GetDocumentXDSbDocumentMetadata(filter).extrinsicObjectId, entry.ExtrinsicObjectId)
+        Dim update = DocumentSet("PZNTST80A01H501A", "7.2", "secondo")
+        update.DocumentEntries(0).DocumentName = "Referto corretto"
+        manager.MetadataUpdateDocumentSet(update, entry.RepositoryUniqueId, entry.ExtrinsicObjectId, 1)
+        Assert.Equal("", manager.LastErrorXDSb)
+        Assert.Equal("Referto corretto", manager.FindDocuments(PatientFilter("PZNTST80A01H501A")).Single().Name)
 
         Assert.Null(manager.RetrieveDocumentSet("7.9", "2.16.840.1.113883.2.9.2.100.4.5"))
         Assert.NotEqual("", manager.LastErrorXDSb)
