@@ -3,6 +3,7 @@ Imports System.Xml
 Imports MedirLibrary.MedirLibrary
 
 ' IntegrazioneMedirCom as its COM client uses it, with the smart-card stand-in holding signer.pfx (PIN "test").
+<Collection("Medir")>
 Public Class MedirTests
     Private Const Ricetta As String = "<ClinicalDocument><legalAuthenticator><assignedEntity/></legalAuthenticator></ClinicalDocument>"
     Private ReadOnly infoPath As String = Path.Combine(Path.GetTempPath(), "medir-" & Guid.NewGuid().ToString("N"))
@@ -22,7 +23,7 @@ Public Class MedirTests
     End Function
 
     ' Answers, while the job runs, each form that it shows (the job's modal loop runs the timer).
-    Private Function AnswerForms(ByVal answer As Action(Of System.Windows.Forms.Form)) As System.Windows.Forms.Timer
+    Friend Shared Function AnswerForms(ByVal answer As Action(Of System.Windows.Forms.Form)) As System.Windows.Forms.Timer
         Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
                                    For Each form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
@@ -47,6 +48,13 @@ Public Class MedirTests
         Dim medir = Initialized("test")
         Assert.False(medir.SmartCardReady)
         Assert.Contains("Lettore di Smart Card assente", medir.GetErrors())
+    End Sub
+
+    <Fact>
+    Public Sub AServiceJobWithoutTheServicesReportsTheFailedConnection()
+        Dim medir = Initialized("test")
+        Assert.Null(medir.IdentificaPaziente("BNCNNA70B41H501X", "RSSMRA70A01H501S"))
+        Assert.Contains("IdentificaPaziente: Error: ConnectFailure", medir.GetErrors())
     End Sub
 
     <Fact>
