@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Example client: creates the COM classes by ProgId and calls their jobs against a gateway
 ''' (the stand-in server), printing what each call returns.
-''' Usage: Example.exe gatewayUrl user password documentFile patientCodiceFiscale cardPin cdaFile xslFile
+''' Usage: Example.exe gatewayUrl user password documentFile patientCodiceFiscale cardPin cdaFile xslFile assunzioneFile operatorCode
+''' (MedirLibrary's service jobs go to the regional services stand-in named in sardegna.config)
 ''' </summary>
 Module Client
 
@@ -49,11 +50,53 @@ Module Client
         Show("GeneraIUP", medir.GeneraIUP("12345"), medir.GetErrors())
         Show("FormatCDA2", medir.FormatCDA2(IO.File.ReadAllText(cda), xsl), medir.GetErrors())
         Show("FirmaDocumento", medir.FirmaDocumento(cda, cda & ".firmato.xml", doctor, "12345"), medir.GetErrors())
-        Try
-            Show("GetCodiceRegionaleMedico", medir.GetCodiceRegionaleMedico(doctor), medir.GetErrors())
-        Catch ex As Exception
-            Show("GetCodiceRegionaleMedico", ex.Message, medir.GetErrors())
-        End Try
+        Show("GetCodiceRegionaleMedico", medir.GetCodiceRegionaleMedico(doctor), medir.GetErrors())
+        Dim assunzione = args(8), operatore = args(9)
+        medir.FirmaAssunzione(assunzione, assunzione & ".firmato.xml", doctor, "12345")
+        Show("InviaAssunzioneResponsabilitaOperatore", medir.InviaAssunzioneResponsabilitaOperatore(assunzione & ".firmato.xml", doctor, "12345"), medir.GetErrors())
+        Dim assumption As Byte() = medir.GetAssunzioniResponsabilitaOperatore(doctor, operatore)
+        Show("GetAssunzioniResponsabilitaOperatore", If(assumption Is Nothing, Nothing, Text.Encoding.GetEncoding("iso-8859-1").GetString(assumption)), medir.GetErrors())
+        Dim anagrafica = medir.IdentificaPaziente(patient, doctor)
+        Show("IdentificaPaziente", If(anagrafica Is Nothing, Nothing, String.Join(" ", anagrafica.OID, anagrafica.cf, anagrafica.cognome, anagrafica.nome, anagrafica.sesso, anagrafica.datan)), medir.GetErrors())
+        Dim scelta = medir.CaricaSceltaPaziente(anagrafica?.OID, doctor)
+        Show("CaricaSceltaPaziente", If(scelta Is Nothing, Nothing, String.Join(" ", scelta.CFMMG, scelta.cognomeMMG, scelta.nomeMMG, scelta.dataAssociazione)), medir.GetErrors())
+        Dim sent As String() = medir.InviaDocumento(cda & ".firmato.xml", doctor, "12345")
+        Show("InviaDocumento", If(sent Is Nothing, Nothing, sent(0) & " " & sent(1)), medir.GetErrors())
+        ' With the patient present the library asks for the patient's card and PIN in its forms: answered here as the operator would.
+        Dim operatorAnswers As New System.Windows.Forms.Timer With {.Interval = 500}
+        AddHandler operatorAnswers.Tick, Sub()
+                                             For Each form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).Where(Function(f) f.Visible).ToList()
+                                                 For Each pin In form.Controls.Find("txt_PinBpx", True)
+                                                     pin.Text = cardPin
+                                                 Next
+                                                 CType(form.Controls.Find("cmdOk", True)(0), System.Windows.Forms.Button).PerformClick()
+                                             Next
+                                         End Sub
+        operatorAnswers.Start()
+        For Each present In {False, True}
+            Dim documents = medir.RecuperaDocumenti(doctor, "12345", patient, "", "", "", "", "", "10", present)
+            Show("RecuperaDocumenti" & If(present, " (patient present)", ""), documents.Count & " document(s)", medir.GetErrors())
+            For Each document As MedirLibrary.MedirLibrary.ItemDocumento In documents
+                Show("  RecuperaDocumento " & document.prescriptionId & " " & document.tipoDocumento & " " & document.dataCreazione,
+                     medir.RecuperaDocumento(doctor, "12345", document.prescriptionId, document.repositoryId, document.CodificaMedir), medir.GetErrors())
+            Next
+        Next
+        operatorAnswers.Stop()
+        Dim subscriptions = medir.ScaricaSottoscrizioni(doctor, doctor)
+        Show("ScaricaSottoscrizioni", If(subscriptions Is Nothing, Nothing, subscriptions.Count & " subscription(s)"), medir.GetErrors())
+        For Each sottoscrizione As MedirLibrary.MedirLibrary.ItemSottoscrizione In If(subscriptions, New Collection)
+            Dim notifications = medir.GetNotifiche(doctor, False, 10, sottoscrizione.Identificatore)
+            Show("  GetNotifiche " & sottoscrizione.URN, If(notifications Is Nothing, Nothing, notifications.Count & " unread"), medir.GetErrors())
+            For Each notification As MedirLibrary.MedirLibrary.ItemNotifica In If(notifications, New Collection)
+                Show("    notifica", String.Join(" ", notification.CodificaMedir & notification.PrescriptionId, notification.TipoDocumento, notification.DataCreazione, notification.PatientId), "")
+            Next
+        Next
+        Dim certificate As String() = medir.InviaMalattia(doctor, "8", "200", patient, "Via Roma", "1", "09100", "B354", "", "", "", "", "", "", "", "",
+            "J11", "Sindrome influenzale", Date.Today.ToString("dd/MM/yyyy"), Date.Today.ToString("dd/MM/yyyy"), Date.Today.AddDays(3).ToString("dd/MM/yyyy"), "I", "A", "M", "N", "N", "N")
+        Show("InviaMalattia", If(certificate Is Nothing, Nothing, certificate(0) & " " & certificate(1)), medir.GetErrors())
+        Dim cancelled As String() = medir.AnnullaMalattia(doctor, "8", "200", patient, certificate?(1), Date.Today.ToString("dd/MM/yyyy"))
+        Show("AnnullaMalattia", If(cancelled Is Nothing, Nothing, cancelled(0) & " " & cancelled(1)), medir.GetErrors())
+        Show("AnnullaMalattia (again)", medir.AnnullaMalattia(doctor, "8", "200", patient, certificate?(1), Date.Today.ToString("dd/MM/yyyy")), medir.GetErrors())
     End Sub
 
 End Module
