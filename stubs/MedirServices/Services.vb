@@ -20,7 +20,7 @@ Namespace MedirServices
         ''' <summary>Roots of the ids: fiscal codes, patients, personnel (regional codes), document types, confidentiality.</summary>
         Private Const CfRoot = "2.16.840.1.113883.2.9.4.3.2.", PatientRoot = "2.16.840.1.113883.2.9.2.200.4.1.", PersonnelRoot = "2.16.840.1.113883.2.9.2.200.4.2."
         Private Const LoincRoot = "2.16.840.1.113883.6.1.", ConfidentialityRoot = "2.16.840.1.113883.5.25."
-        Public Const RepositoryId = "2.16.840.1.113883.2.9.2.200.4.5"
+        Private Const RepositoryId = "2.16.840.1.113883.2.9.2.200.4.5"
 
         ''' <summary>Entries given at the start, split at ":", by kind: medico, paziente, sottoscrizione.</summary>
         Private ReadOnly _given As ILookup(Of String, String())
@@ -52,17 +52,16 @@ Namespace MedirServices
             Return New FaultException(New FaultReason(reason), New FaultCode("Sender"))
         End Function
 
-        ''' <summary>The entry given at the start whose field is the id sent, its root taken off.</summary>
+        ''' <summary>The entry given at the start whose field (or, for a patient, either id) is the id sent, its root taken off.</summary>
         Private Function Given(kind As String, field As Integer, id As String) As String()
             Dim value = If(id, "").Replace(CfRoot, "").Replace(PatientRoot, "")
-            Dim found = _given(kind).FirstOrDefault(Function(g) g(field) = value)
+            Dim found = _given(kind).FirstOrDefault(Function(g) g(field) = value OrElse (kind = "paziente" AndAlso g(2) = value))
             If found Is Nothing Then Throw Fault("Nessun " & kind & " con identificativo " & id)
             Return found
         End Function
 
         Private Function Patient(id As String) As String()
-            Dim value = If(id, "").Replace(CfRoot, "").Replace(PatientRoot, "")
-            Return Given("paziente", If(_given("paziente").Any(Function(g) g(2) = value), 2, 1), id)
+            Return Given("paziente", 1, id)
         End Function
 
 #Region "Personnel"
