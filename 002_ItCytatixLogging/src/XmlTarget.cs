@@ -14,6 +14,7 @@ namespace It.Cytatix.Logging
         private long _estimatedFileSize = 0;       // store the estimated file dimension
         private long _archiveAboveXmlSize = -1;
         private string _headerParking = "";
+        private readonly object _headerLock = new object();
 
         public void initialize()
         {
@@ -31,7 +32,7 @@ namespace It.Cytatix.Logging
 
             if (System.IO.File.Exists(this._realFilePath))
             {
-                lock (HeaderParking)
+                lock (_headerLock)
                 {
                     HeaderParking = (this.Header as NLog.Layouts.SimpleLayout)?.Text ?? "";
                     this.Header = "";
@@ -87,11 +88,11 @@ namespace It.Cytatix.Logging
                             FileInfo file = new FileInfo(this._realFilePath);
                             EstimatedFileSize = file.Length;
 
-                            if (base.ArchiveAboveSize < EstimatedFileSize + bytesToWriteSize)
+                            if (this.ArchiveAboveXmlSize < EstimatedFileSize + bytesToWriteSize)
                             {
                                 // archento il log attuale e poi creo un nuovo file
                                 // per fare ciò rinomino il file corrente con il nome di archiviazione ed elimino il file principale.
-                                newRealFilePath = this._realFilePath.Substring(0, this._realFilePath.LastIndexOfAny(new char[] { '\\', '/' })) + "\\" +
+                                newRealFilePath = this._realFilePath.Substring(0, this._realFilePath.LastIndexOfAny(new char[] { '\\', '/' }) + 1) +
                                                     file.CreationTime.ToString("yyyy.MM.dd_HH.mm.ss") + "_Log.xml";
 
                                 this.close();
@@ -108,12 +109,18 @@ namespace It.Cytatix.Logging
                                         File.Delete(this._realFilePath);
                                         break;
                                     }
-                                    catch
+                                    catch when (File.Exists(newRealFilePath))
                                     {
+                                        // only a name already taken by an archive is retried under a new name
                                         if (tmp != "")
                                             newRealFilePath = newRealFilePath.Replace(tmp, "_" + tmp);
                                         else
                                             newRealFilePath += "_";
+                                    }
+                                    catch
+                                    {
+                                        // any other failure leaves the log where it is, and writing goes on
+                                        break;
                                     }
                                 }
                                 this.initialize(); // refresh header     
@@ -156,7 +163,7 @@ namespace It.Cytatix.Logging
 
             base.Write(logEvent);
 
-            lock (HeaderParking)
+            lock (_headerLock)
             {//ricostruisco l'header precedente
                 if (!String.IsNullOrEmpty(HeaderParking))
                 {
@@ -168,13 +175,13 @@ namespace It.Cytatix.Logging
 
         public void close()
         {
-            base.CloseTarget();
+            this.CloseTarget();
         }
         protected override void CloseTarget()
         {
             base.CloseTarget();
 
-            lock (HeaderParking)
+            lock (_headerLock)
             {//ricostruisco l'header precedente
                 if (!String.IsNullOrEmpty(HeaderParking))
                 {

@@ -54,6 +54,34 @@ public class LoggingTests
     }
 
     [Fact]
+    public void XmlTargetArchivesAFullLogNamedWithoutDirectory()
+    {
+        // NLog puts a file named without directory in the base directory; the target looks for it in the current one.
+        string dir = AppDomain.CurrentDomain.BaseDirectory, name = Guid.NewGuid() + ".xml", cwd = Environment.CurrentDirectory;
+        Environment.CurrentDirectory = dir;
+        try
+        {
+            string xml = File.ReadAllText(ConfigPath).Replace("${basedir}/logs/Log.xml", name).Replace("footer=", "archiveAboveXmlSize=\"300\" footer=");
+            for (int i = 0; i < 2; i++)
+            {
+                var factory = new LogFactory(XmlLoggingConfiguration.CreateFromXmlString(xml));
+                LogWith(factory, name + " " + i);
+                factory.Shutdown();
+            }
+        }
+        finally
+        {
+            Environment.CurrentDirectory = cwd;
+        }
+        string Events(string path) => string.Join(",", XDocument.Load(path).Root.Elements("event").Select(e => e.Value));
+        string archive = Directory.GetFiles(dir, "*_Log.xml").Single(f => File.ReadAllText(f).Contains(name));
+        Assert.Equal(name + " 0", Events(archive));
+        Assert.Equal(name + " 1", Events(Path.Combine(dir, name)));
+        File.Delete(archive);
+        File.Delete(Path.Combine(dir, name));
+    }
+
+    [Fact]
     public void LevelNumberFollowsTheLoggingLevels()
     {
         ConfigurationItemFactory.Default.RegisterItemsFromAssembly(typeof(XmlTarget).Assembly);
