@@ -58,7 +58,7 @@ namespace GarleTo
             byte[]                                       encodedString;
 
             // Creo una strignan in utf-8
-            encodedString = Encoding.Default.GetBytes(xmlDocumentToSign);
+            encodedString = Encoding.UTF8.GetBytes(xmlDocumentToSign);
             var msg       = Encoding.UTF8.GetString(encodedString);
 
             var                                             author1                                                = new XmlDocument();
@@ -72,7 +72,7 @@ namespace GarleTo
             var                                             document                                               = new TElXMLDOMDocument();
             using (var stream = GenerateStreamFromString(author1.InnerXml))
             {
-                document.LoadFromStream(stream, "iso-8859-1",true);
+                document.LoadFromStream(stream, "utf-8",true);
             }
 
 
@@ -228,10 +228,11 @@ namespace GarleTo
             catch (Exception ex)
             {
                 String mess = ex.Message;
+                fs?.Close();
+                throw;
             }
 
-            // fs stays null when the file could not be opened, so it is closed only when it was
-            // actually opened.
+            // Errors reach the caller; fs is closed here once the document is loaded.
             if (fs != null)
                 fs.Close();
            
