@@ -22,14 +22,12 @@
             _Asl.CodiceAsl = value
         End Set
     End Property
-    Property DescrizioneAsl As Integer?
+    Property DescrizioneAsl As String
         Get
-            ' Stored text is converted on every read, so non-numeric text throws here.
-            Return CInt(_Asl.DescrizioneAsl)
+            Return _Asl.DescrizioneAsl
         End Get
-        Set(value As Integer?)
-            ' Assigning Nothing throws, because Value is read without a check.
-            _Asl.DescrizioneAsl = CStr(value.Value)
+        Set(value As String)
+            _Asl.DescrizioneAsl = value
         End Set
     End Property
     ''' <summary>

@@ -48,8 +48,8 @@ Public Class WrpStoredQueryFilter
     Public ReadOnly Property GetStoredQueryFilter As XDSbStoredQueryFilter
         Get
             ' Copies the identifier again because the public field may have been swapped directly.
-            ' Reading this requires XDSDocumentEntryPatientId to be set.
-            _XDSbStoredQueryFilter.XDSDocumentEntryPatientId = XDSDocumentEntryPatientId.objPatientIdentifier
+            ' A cleared XDSDocumentEntryPatientId leaves the filter without a patient id.
+            _XDSbStoredQueryFilter.XDSDocumentEntryPatientId = XDSDocumentEntryPatientId?.objPatientIdentifier
             ' Returns the held filter itself, not a copy, so changes made to it show up through
             ' this wrapper's properties.
             Return _XDSbStoredQueryFilter

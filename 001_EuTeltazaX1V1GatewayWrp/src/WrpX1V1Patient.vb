@@ -533,8 +533,8 @@ Public Class WrpX1V1Patient
             Return _EsenzioniPersona
         End Get
         Set(ByVal value As Collection(Of WrpEsenzionePersona))
-            _X1V1Patient.EsenzioniPersona = TryCast(CObj(value), Collection(Of Eu.Teltaza.X1V1Gateway.EsenzionePersona))
             _EsenzioniPersona = value
+            CloneEsenzioniPersona()
         End Set
     End Property
     Public Property CodiceSTP() As String
@@ -604,7 +604,7 @@ Public Class WrpX1V1Patient
             _X1V1Patient.ASLResidenza = _ASLResidenza.objAsl
             _X1V1Patient.ASLAssistenza = _ASLAssistenza.objAsl
             _X1V1Patient.MedicoMMG = _MedicoMMG.objMedico
-            _X1V1Patient.EsenzioniPersona = TryCast(CObj(EsenzioniPersona), Collection(Of Eu.Teltaza.X1V1Gateway.EsenzionePersona))
+            CloneEsenzioniPersona()
             Return _X1V1Patient
         End Get
         Set(ByVal value As Eu.Teltaza.X1V1Gateway.X1V1Patient)
@@ -624,13 +624,14 @@ Public Class WrpX1V1Patient
             _ASLResidenza.objAsl = value.ASLResidenza
             _ASLAssistenza.objAsl = value.ASLAssistenza
             _MedicoMMG.objMedico = value.MedicoMMG
-            _EsenzioniPersona = TryCast(CObj(value.EsenzioniPersona), Collection(Of WrpEsenzionePersona))
+            _EsenzioniPersona = New Collection(Of WrpEsenzionePersona)(value.EsenzioniPersona.Select(Function(e) New WrpEsenzionePersona With {.objEsenzionePersona = e}).ToList())
         End Set
     End Property
 
     Private Sub CloneEsenzioniPersona()
         'Clonazione collezione esenzioni
         Me._X1V1Patient.EsenzioniPersona.Clear()
+        If _EsenzioniPersona Is Nothing Then Return
         For Each Esenzione As WrpEsenzionePersona In _EsenzioniPersona
             Me._X1V1Patient.EsenzioniPersona.Add(Esenzione.objEsenzionePersona)
         Next

@@ -256,11 +256,11 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In WrpXDSDocSet.DocumentEntries
-                ' On failure the converter records its own error and returns Nothing, and that
-                ' result is added as returned. Each conversion also clears the last-error fields,
-                ' so the next entry's conversion erases an error from an earlier entry. The
-                ' gateway call still runs afterwards.
-                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
+                ' On failure the converter records its own error and returns Nothing; its text
+                ' then ends the call through the catch below, so no set with a missing entry is sent.
+                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
+                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
+                objXDSDocumentSet.DocumentEntries.Add(objDoc)
             Next
 
             ' chiama il metodo
@@ -372,7 +372,9 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In XDSDocSet.DocumentEntries
-                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
+                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
+                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
+                objXDSDocumentSet.DocumentEntries.Add(objDoc)
             Next
 
             ' The gateway's string result is returned unchanged, and Nothing means failure. Unlike
@@ -908,12 +910,12 @@ Public Class WrpX1V1XDSbManager
 
             ' definisce l'oggetto dalla classe wrapper in quello della classe nativa per tenere la firma del metodo
             Dim objAssociations As New XDSbAssociations()
-            ' HasAppend and IsAppendedTo are taken from the caller's object before the query is
+            ' All four association fields are taken from the caller's object before the query is
             ' sent.
             objAssociations.HasAppend = Associations.HasAppend
             objAssociations.IsAppendedTo = Associations.IsAppendedTo
-            objAssociations.IsReplacedBy = objAssociations.IsReplacedBy
-            objAssociations.Replaces = objAssociations.Replaces
+            objAssociations.IsReplacedBy = Associations.IsReplacedBy
+            objAssociations.Replaces = Associations.Replaces
 
             ' esegue la chiamata al gateway nativo
             Dim objDocument As XDSbDocumentMetadata = _X1V1XDSbManager.GetDocumentsAndAssociations(Filter.GetStoredQueryFilter, objAssociations)
@@ -1164,7 +1166,9 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In WrpXDSDocSet.DocumentEntries
-                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
+                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
+                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
+                objXDSDocumentSet.DocumentEntries.Add(objDoc)
             Next
 
             ' chiama il metodo: necessita che il sourceDocumentUniqueId sia presente nella lista delle entry
@@ -1198,8 +1202,7 @@ Public Class WrpX1V1XDSbManager
     ''' <param name="NewStatus">Rappresenta il nuovo stato dell'oggetto XDSb che viene richiesto di aggiornare attraverso la StatusUpdate</param>
     Public Sub StatusUpdateDocumentSet(ByVal WrpXDSDocSet As WrpXDSbDocumentSet, ByVal PatientIdentifier As WrpPatientIdentifier, ByVal TargetObject As String, ByVal OriginalStatus As WrpXDSbStatus, ByVal NewStatus As WrpXDSbStatus)
         ' Errors are recorded rather than thrown. Every document entry is converted before the
-        ' patient identifier, so a conversion error on any entry is cleared by the next entry's
-        ' conversion.
+        ' patient identifier, and a conversion error on any entry ends the call.
         Dim objXDSDocumentSet As XDSbDocumentSet
         Dim objPatientIdentifier As PatientIdentifier
 
@@ -1219,7 +1222,9 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In WrpXDSDocSet.DocumentEntries
-                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
+                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
+                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
+                objXDSDocumentSet.DocumentEntries.Add(objDoc)
             Next
 
             ' trasforma l'oggetto
@@ -1274,7 +1279,9 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In WrpXDSDocSet.DocumentEntries
-                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
+                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
+                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
+                objXDSDocumentSet.DocumentEntries.Add(objDoc)
             Next
 
             ' A Nothing PatientIdentifier throws here and ends in the generic catch before the

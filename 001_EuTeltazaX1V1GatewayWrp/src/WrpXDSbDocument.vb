@@ -239,11 +239,11 @@ Public Class WrpXDSbDocument
 
         Try
             ' File.Create overwrites an existing file at fullPath.
-            Dim TempstreamReader As IO.FileStream = IO.File.Create(fullPath)
-            ' The byte count comes from the same FileByteStream array. If no bytes were set,
-            ' reading Length throws NullReferenceException.
-            TempstreamReader.Write(Me.GetFileByteStream, 0, Me._XDSbDocument.FileByteStream.Length)
-            TempstreamReader.Close()
+            Using TempstreamReader As IO.FileStream = IO.File.Create(fullPath)
+                ' The byte count comes from the same FileByteStream array. If no bytes were set,
+                ' reading Length throws NullReferenceException, and the file is closed all the same.
+                TempstreamReader.Write(Me.GetFileByteStream, 0, Me._XDSbDocument.FileByteStream.Length)
+            End Using
         Catch ex As Exception
             Throw ex
 

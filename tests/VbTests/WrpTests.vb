@@ -76,6 +76,21 @@ Public Class WrpTests
 
         Assert.Null(manager.RetrieveDocumentSet("7.9", "2.16.840.1.113883.2.9.2.100.4.5"))
         Assert.NotEqual("", manager.LastErrorXDSb)
+
+        filter.XDSDocumentEntryPatientId = Nothing
+        filter.XDSDocumentEntryUniqueId = "7.2"
+        Assert.Equal("7.2", manager.GetDocumentXDSbDocumentMetadata(filter).DocumentUniqueId)
+    End Sub
+
+    <Fact>
+    Public Sub XDSb_ASetWithAnEntryThatCannotBeConverted_IsNotSent()
+        Dim manager = Connect(New WrpX1V1XDSbManager)
+        Dim docSet = DocumentSet("PZNTST80A01H501B", "9.1", "primo")
+        docSet.DocumentEntries(0).patientId = Nothing
+        docSet.AddXDSbDoc(DocumentSet("PZNTST80A01H501B", "9.2", "secondo").DocumentEntries(0))
+        manager.ProvideAndRegisterDocumentSet(docSet)
+        Assert.Contains("NullReferenceException", manager.LastErrorXDSb)
+        Assert.Empty(manager.FindDocuments(PatientFilter("PZNTST80A01H501B")))
     End Sub
 
     <Fact>
@@ -98,11 +113,16 @@ Public Class WrpTests
     <Fact>
     Public Sub Patients_AreInsertedFoundAndLookedUpByEveryId()
         Dim manager = Connect(New WrpX1V1PatientManager)
-        Dim patient As New WrpX1V1Patient With {.CodiceFiscale = "NRIGLI60C41H501Q", .Cognome = "Neri", .Nome = "Giulia"}
+        Dim patient As New WrpX1V1Patient With {.CodiceFiscale = "NRIGLI60C41H501Q", .Cognome = "Neri", .Nome = "Giulia",
+            .EsenzioniPersona = New ObjectModel.Collection(Of WrpEsenzionePersona) From {New WrpEsenzionePersona With {.CodiceEsenzione = "048"}}}
+        patient.ASLResidenza.DescrizioneAsl = "ASL Roma 1"
         Dim id = manager.InsertPatient(patient)
         Assert.True(id.HasValue, manager.LastError)
         Dim filter As New WrpX1V1PatientQueryFilter With {.Cognome = "ner"}
-        Assert.Equal("NRIGLI60C41H501Q", manager.FindPatients(filter, WrpPatientManager_AdditionalInfo.None, 10).Single().CodiceFiscale)
+        Dim found = manager.FindPatients(filter, WrpPatientManager_AdditionalInfo.None, 10).Single()
+        Assert.Equal("NRIGLI60C41H501Q", found.CodiceFiscale)
+        Assert.Equal("048", found.EsenzioniPersona.Single().CodiceEsenzione)
+        Assert.Equal("ASL Roma 1", found.ASLResidenza.DescrizioneAsl)
         Dim regionale = manager.GetIdRegionalePersonaFromIdPersona(id.Value)
         Assert.Equal(id, manager.GetIdPersonaFromIdRegionalePersona(regionale))
         Assert.Equal(id, manager.GetIdPersonaFromIdMaster(manager.GetIdMasterFromIdPersona(id.Value)))
