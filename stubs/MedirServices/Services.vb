@@ -194,7 +194,7 @@ Namespace MedirServices
         Private Shared Function Notification(d As Documento) As NotificationBroker.NotificationMessage
             Dim ns As XNamespace = "urn:medir:PublishSubscribe:types:1.0"
             Dim body As New XElement(ns + "Notifica", New XElement(ns + "EventoSanitario", New XElement(ns + "documentUniqueID", d.Id), New XElement(ns + "repositoryUniqueID", RepositoryId),
-                New XElement(ns + "classCode", LoincRoot & d.Type), New XElement(ns + "creationTime", d.Created.ToString("s")), New XElement(ns + "documentStatus", d.Status),
+                New XElement(ns + "classCode", LoincRoot & d.Type), New XElement(ns + "creationTime", d.Created.ToString("yyyyMMddHHmmss")), New XElement(ns + "documentStatus", d.Status),
                 New XElement(ns + "confidentialityCode", ConfidentialityRoot & d.Confidentiality), New XElement(ns + "patientId", d.PatientIds.FirstOrDefault(Function(i) i.StartsWith(CfRoot)))))
             Return New NotificationBroker.NotificationMessage With {.MessageBody = body.ToString(), .MessageTopic = "EventoSanitario", .Status = NotificationBroker.NotificationMessageStatus.READY,
                 .MessageIdentifier = New NotificationBroker.Identifier With {.UniqueID = "urn:uuid:" & Guid.NewGuid().ToString()}}

@@ -79,12 +79,14 @@ Public Class MedirServicesTests
     <Fact>
     Public Sub Documents_SentAreFoundByTheFiltersAndReadBack()
         Dim sent As String() = medir.InviaDocumento(Cda(MedirServicesFixture.Patient, "11506-3"), Doctor, "12345")
-        medir.InviaDocumento(Cda(MedirServicesFixture.Patient, "57833-6"), Doctor, "12345")
+        medir.InviaDocumento(Cda(MedirServicesFixture.Patient, "47045-0"), Doctor, "12345")
         Dim found = medir.RecuperaDocumenti(Doctor, "12345", "", "77", "11506-3", "Approved", Date.Today.ToString(), "", "5", False)
         Dim item As ItemDocumento = found.Cast(Of ItemDocumento).Single()
         Assert.Equal({sent(0), sent(1), "11506-3", "R", "20261201101500"}, {item.CodificaMedir & item.prescriptionId, item.repositoryId, item.tipoDocumento, item.visibilitaDocumento, item.dataCreazione})
         Assert.Equal(1, medir.RecuperaDocumenti(Doctor, "12345", MedirServicesFixture.Patient, "", "", "", "", "", "1", False).Count)
         Assert.Equal(0, medir.RecuperaDocumenti(Doctor, "12345", MedirServicesFixture.Patient, "", "", "Deprecated", "", "", "5", False).Count)
+        Dim generic = medir.RecuperaDocumenti(Doctor, "12345", "", "77", "47045-0", "", "", "2099-12-31", "5", False)
+        Assert.Equal("Referto Generico", generic.Cast(Of ItemDocumento).Single().TipoDocumentoDescrizione)
 
         Assert.Contains("<code code=""11506-3""", medir.RecuperaDocumento(Doctor, "12345", item.prescriptionId, item.repositoryId, item.CodificaMedir))
         Assert.Null(medir.RecuperaDocumento(Doctor, "12345", "1.2.3", item.repositoryId, ""))
@@ -100,6 +102,7 @@ Public Class MedirServicesTests
                                            End Sub)
         Dim found = medir.RecuperaDocumenti(Doctor, "12345", MedirServicesFixture.Patient, "", "34105-7", "", "", "", "5", True)
         timer.Stop()
+        Assert.True(found.Count = 1, medir.GetErrors())
         Assert.Equal("34105-7", found.Cast(Of ItemDocumento).Single().tipoDocumento)
 
         timer = MedirTests.AnswerForms(Sub(form) CType(form.Controls.Find("cmdUndo", True)(0), System.Windows.Forms.Button).PerformClick())
@@ -116,7 +119,7 @@ Public Class MedirServicesTests
         medir.InviaDocumento(Cda(MedirServicesFixture.Patient, "11488-4"), Doctor, "12345")
 
         Dim notification As ItemNotifica = medir.GetNotifiche(Doctor, False, 10, subscription.Identificatore).Cast(Of ItemNotifica).Single()
-        Assert.Equal({sent(0), MedirServicesFixture.Subscribed, "11488-4", "R"}, {notification.CodificaMedir & notification.PrescriptionId, notification.PatientId, notification.TipoDocumento, notification.VisibilitaDocumento})
+        Assert.Equal({sent(0), MedirServicesFixture.Subscribed, "11488-4", "R", "01/12/2026"}, {notification.CodificaMedir & notification.PrescriptionId, notification.PatientId, notification.TipoDocumento, notification.VisibilitaDocumento, notification.DataCreazione})
         Assert.Equal(0, medir.GetNotifiche(Doctor, False, 10, subscription.Identificatore).Count)
         Assert.Equal(1, medir.GetNotifiche(Doctor, True, 10, subscription.Identificatore).Count)
         Assert.Null(medir.GetNotifiche(Doctor, True, 10, "urn:uuid:0"))

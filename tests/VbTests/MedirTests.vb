@@ -81,6 +81,9 @@ Public Class MedirTests
         Assert.NotNull(medir.FirmaAssunzione(source, signed, "RSSMRA70A01H501S", "12345"))
         doc.Load(signed)
         Assert.Equal("MedicalRequestor", doc.GetElementsByTagName("Signature", SignedXml.XmlDsigNamespaceUrl)(0).ParentNode.Name)
+        signer = New SignedXml(doc)
+        signer.LoadXml(CType(doc.GetElementsByTagName("Signature", SignedXml.XmlDsigNamespaceUrl)(0), XmlElement))
+        Assert.True(signer.CheckSignature())
     End Sub
 
     <Fact>
@@ -95,7 +98,11 @@ Public Class MedirTests
         timer.Stop()
         Assert.True(String.IsNullOrEmpty(medir.GetErrors()))
         Assert.True(medir.SmartCardReady)
-        Assert.Equal("test", File.ReadAllText(Path.Combine(infoPath, "RSSMRA70A01H501S_authCert_pin")))
+        Assert.DoesNotContain("test", File.ReadAllText(Path.Combine(infoPath, "RSSMRA70A01H501S_authCert_pin")))
+        medir = New IntegrazioneMedirCom()
+        medir.Initialize(infoPath, "RSSMRA70A01H501S", False)
+        Assert.True(String.IsNullOrEmpty(medir.GetErrors()))
+        Assert.True(medir.SmartCardReady)
     End Sub
 
     <Fact>

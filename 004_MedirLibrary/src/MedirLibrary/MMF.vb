@@ -17,6 +17,9 @@ Namespace MedirLibrary
         End Sub
 
         Public Sub CreaFileMappatoInMemoria(ByVal fileData As String, Optional ByVal mutex As String = "MutexMMF")
+            ' The named mutex keeps readers and writers of every process from meeting halfway.
+            Dim mutexMMF As New Threading.Mutex(False, mutex)
+            mutexMMF.WaitOne()
             Try
                 ' Create a view stream to write to the memory-mapped file.
                 Using writeStream As MemoryMappedFiles.MemoryMappedViewStream = mappedFile.CreateViewStream
@@ -28,11 +31,16 @@ Namespace MedirLibrary
 
                 End Using
             Catch ex As Exception
+                Throw
             Finally
+                mutexMMF.ReleaseMutex()
+                mutexMMF.Dispose()
             End Try
         End Sub
 
         Public Function LeggiFileMappatoInMemoria(Optional ByVal mutex As String = "MutexMMF") As String
+            Dim mutexMMF As New Threading.Mutex(False, mutex)
+            mutexMMF.WaitOne()
             Try
                 ' Create a view stream to read from the memory-mapped file.
                 Using readStream As MemoryMappedFiles.MemoryMappedViewStream = mappedFile.CreateViewStream
@@ -46,6 +54,8 @@ Namespace MedirLibrary
                 ' indistinguishable from an empty stored value.
                 Return String.Empty
             Finally
+                mutexMMF.ReleaseMutex()
+                mutexMMF.Dispose()
             End Try
         End Function
 

@@ -262,9 +262,7 @@ Friend Class SosepeSecurity
         End If
         If Not (richiestaPin) Then
             If IO.File.Exists(_authCertPinFile) Then
-                Using sr As New IO.StreamReader(_authCertPinFile)
-                    _authCertPin = sr.ReadToEnd
-                End Using
+                _authCertPin = Text.Encoding.UTF8.GetString(Security.Cryptography.ProtectedData.Unprotect(IO.File.ReadAllBytes(_authCertPinFile), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser))
             End If
         Else
             If (IO.File.Exists(_authCertPinFile)) Then IO.File.Delete(_authCertPinFile)
@@ -317,8 +315,9 @@ Friend Class SosepeSecurity
 
                     If myFormChangePin.Tag = "OK" Then
                         Millennium.Security.X509Certificate2Extension.SetPinForPrivateKey(myCert, myFormChangePin.txt_PinBpx.Text)
-                        Using sw As New IO.StreamWriter(certPinFile)
-                            sw.Write(myFormChangePin.txt_PinBpx.Text)
+                        ' The PIN is kept encrypted for the current Windows user only.
+                        Using sw As New IO.BinaryWriter(IO.File.Create(certPinFile))
+                            sw.Write(Security.Cryptography.ProtectedData.Protect(Text.Encoding.UTF8.GetBytes(myFormChangePin.txt_PinBpx.Text), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser))
                         End Using
                     Else
                         Throw New Millennium.Security.PinException("Nessun Pin Scelto", New Exception("Nessun Pin Scelto"))

@@ -26,7 +26,7 @@ Namespace MedirLibrary
             If Not codifica.EndsWith(".") Then
                 Return codifica & "." & codice
             Else
-                Return codifica
+                Return codifica & codice
             End If
         End Function
 
@@ -169,13 +169,13 @@ Namespace MedirLibrary
             Dim decodifica As String = ""
             ' Option Compare Text makes these cases ignore letter case.
             Select Case tipo
-                Case ".47045-0"
+                Case "47045-0"
                     decodifica = "Referto Generico"
                 Case "18748-4"
                     decodifica = "Referto Radiologia"
                 Case "11502-2"
                     decodifica = "Referto di Laboratorio - Analisi"
-                Case ".22034-3"
+                Case "22034-3"
                     decodifica = "Referto di Anatomia Patologica"
                 Case "28568-4"
                     decodifica = "Referto di Pronto Soccorso"

@@ -14,13 +14,14 @@ Namespace MedirLibrary
             'Controlla se per l'ambiente di test
             If server.ToLower.IndexOf("fsetest") > 0 Then
                 Try
-                    Dim pinger As New Ping()
-                    Dim reply As PingReply = pinger.Send(server)
-                    If (reply.Status = IPStatus.Success) Then
-                        pingable = True
-                    Else
-                        pingable = False
-                    End If
+                    Using pinger As New Ping()
+                        Dim reply As PingReply = pinger.Send(server)
+                        If (reply.Status = IPStatus.Success) Then
+                            pingable = True
+                        Else
+                            pingable = False
+                        End If
+                    End Using
                     'Ping could throw an exception if the IP address is incorrect.
                     '   Treat it as a null ping.
                 Catch ex As Exception

@@ -170,10 +170,8 @@ Friend Module DocumentRegistryManagerInterface
                     If Not String.IsNullOrEmpty(dataFine) Then
                         reqResult.QueryRequest.RegistrationDataEndSpecified = True
                         ' The end bound is moved to 23:59:59 of the same day so documents
-                        ' registered during that day are included. The "dd/MM/yyyy" string is
-                        ' parsed back with the current culture, so it yields the same day only
-                        ' where that culture reads day before month.
-                        reqResult.QueryRequest.RegistrationDataEnd = Convert.ToDateTime(Convert.ToDateTime(dataFine).ToString("dd/MM/yyyy 23:59:59"))
+                        ' registered during that day are included.
+                        reqResult.QueryRequest.RegistrationDataEnd = Convert.ToDateTime(dataFine).Date.Add(New TimeSpan(23, 59, 59))
                     End If
 
                     posizione = "10"
@@ -182,7 +180,7 @@ Friend Module DocumentRegistryManagerInterface
 
                     ' Only a response with a positive totalResultCount is read. Otherwise the
                     ' collection stays empty.
-                    If Not resultMetadata Is Nothing And Not resultMetadata.AdhocQueryResponse Is Nothing And resultMetadata.AdhocQueryResponse.totalResultCount > 0 Then
+                    If Not resultMetadata Is Nothing AndAlso Not resultMetadata.AdhocQueryResponse Is Nothing AndAlso resultMetadata.AdhocQueryResponse.totalResultCount > 0 Then
                         posizione = "12"
                         With resultMetadata.AdhocQueryResponse
                             'Recupero tutti gli id dei documenti
@@ -364,7 +362,7 @@ Friend Module DocumentRegistryManagerInterface
                         ext.SetPinForPrivateKey(cs, PinSoSePe.txt_PinBpx.Text)
 
                         Dim clientCredentials As New System.ServiceModel.Description.ClientCredentials
-                        clientCredentials.ClientCertificate.Certificate = cs
+                        documentRegistryManager.Credentials.ClientCertificate.Certificate = cs
 
                         Dim tokenParameters As New System.ServiceModel.Security.Tokens.IssuedSecurityTokenParameters
                         Dim symmetricSecurity As New System.ServiceModel.Channels.SymmetricSecurityBindingElement
@@ -420,14 +418,14 @@ Friend Module DocumentRegistryManagerInterface
                             posizione = "9"
                             If Not String.IsNullOrEmpty(dataFine) Then
                                 reqResult.QueryRequest.RegistrationDataEndSpecified = True
-                                reqResult.QueryRequest.RegistrationDataEnd = Convert.ToDateTime(Convert.ToDateTime(dataFine).ToString("dd/MM/yyyy 23:59:59"))
+                                reqResult.QueryRequest.RegistrationDataEnd = Convert.ToDateTime(dataFine).Date.Add(New TimeSpan(23, 59, 59))
                             End If
 
                             posizione = "10"
                             Dim resultMetadata As DocumentRegistryManager.GetMetadataClinicalDocumentsResponse = documentRegistryPort.GetMetadataClinicalDocuments(reqResult)
                             posizione = "11"
 
-                            If Not resultMetadata Is Nothing And Not resultMetadata.AdhocQueryResponse Is Nothing And resultMetadata.AdhocQueryResponse.totalResultCount > 0 Then
+                            If Not resultMetadata Is Nothing AndAlso Not resultMetadata.AdhocQueryResponse Is Nothing AndAlso resultMetadata.AdhocQueryResponse.totalResultCount > 0 Then
                                 posizione = "12"
                                 With resultMetadata.AdhocQueryResponse
                                     'Recupero tutti gli id dei documenti
@@ -547,6 +545,8 @@ Friend Module DocumentRegistryManagerInterface
             errors.SetErrors("Si è verificato un errore in RecuperaDocumenti (Init): " & ex.Message)
         End Try
 
+        WfCNS.Dispose()
+        PinSoSePe.Dispose()
         Return i
 
     End Function

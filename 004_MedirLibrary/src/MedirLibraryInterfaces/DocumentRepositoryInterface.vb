@@ -96,8 +96,8 @@ Namespace MedirLibraryInterfaces
         ''' <summary>
         ''' Same flow for an assunzione document, but without the timezone placeholder, time or
         ''' signatureCode; the signer gets "MedicalRequestor", the element FirmaAssunzione appends
-        ''' its signature tags to. Neither load preserves whitespace, so insignificant whitespace in
-        ''' the signer's output is dropped before saving.
+        ''' its signature tags to. The input is loaded without its whitespace; the signer's output is
+        ''' saved as it is, so the saved signature still holds.
         ''' </summary>
         Public Function FirmaAssunzioneBlackBox(ByRef sicurezza As MedirLibrary.SosepeSecurity, ByRef errors As MedirLibrary.ErrorsManager, ByVal pathDocumentoDaFirmare As String, ByVal pathDocumentoFirmato As String, ByVal certFirma As Security.Cryptography.X509Certificates.X509Certificate2,
                                     ByVal codiceFiscaleMedico As String, ByVal oidMedico As String, ByVal servicesConfiguration As Configuration.Configuration) As String
@@ -133,6 +133,7 @@ Namespace MedirLibraryInterfaces
                 '7. Crea il documento Xml in memoria e lo formatta in modo da eliminare eventuali spazi/caratteri a capo aggiuntivi
                 Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(xmlInput))
                 Dim docOutputXml As XmlDocument = New XmlDocument()
+                docOutputXml.PreserveWhitespace = True
                 docOutputXml.Load(readerOutput)
 
                 '8. Salva il documento
@@ -271,6 +272,7 @@ Namespace MedirLibraryInterfaces
                 '7. Crea il documento Xml in memoria e lo formatta in modo da eliminare eventuali spazi/caratteri a capo aggiuntivi
                 Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(xmlInput))
                 Dim docOutputXml As XmlDocument = New XmlDocument()
+                docOutputXml.PreserveWhitespace = True
                 docOutputXml.Load(readerOutput)
 
                 '8. Salva il documento

@@ -229,10 +229,13 @@ Namespace MedirLibraryInterfaces
                             If String.IsNullOrEmpty(objItem.DataCreazione) Then
                                 objItem.DataCreazione = String.Empty
                             Else
-                                ' Parsed with the current culture. Text it cannot read throws and
-                                ' aborts the whole batch. The time is dropped, and "/" is written
-                                ' as the culture's date separator.
-                                objItem.DataCreazione = Convert.ToDateTime(objItem.DataCreazione).ToString("dd/MM/yyyy")
+                                ' Parsed with the current culture, or as an HL7 timestamp; text
+                                ' neither can read is kept as it is. The time is dropped, and "/"
+                                ' is written as the culture's date separator.
+                                Dim dataCreazione As Date
+                                If Date.TryParse(objItem.DataCreazione, dataCreazione) OrElse Date.TryParseExact(objItem.DataCreazione, {"yyyyMMddHHmmss", "yyyyMMdd"}, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dataCreazione) Then
+                                    objItem.DataCreazione = dataCreazione.ToString("dd/MM/yyyy")
+                                End If
                             End If
 
                             offsetSection = "7"
