@@ -256,11 +256,9 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In WrpXDSDocSet.DocumentEntries
-                ' On failure the converter records its own error and returns Nothing; its text
-                ' then ends the call through the catch below, so no set with a missing entry is sent.
-                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
-                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
-                objXDSDocumentSet.DocumentEntries.Add(objDoc)
+                ' On failure the converter records its own error and rethrows, so the call ends
+                ' through the catch below and no set with a missing entry is sent.
+                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
             Next
 
             ' chiama il metodo
@@ -372,9 +370,7 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In XDSDocSet.DocumentEntries
-                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
-                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
-                objXDSDocumentSet.DocumentEntries.Add(objDoc)
+                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
             Next
 
             ' The gateway's string result is returned unchanged, and Nothing means failure. Unlike
@@ -531,7 +527,7 @@ Public Class WrpX1V1XDSbManager
     Private Function GetXDSbDocumentFromWrpXDSbDocument(ByVal WrpDoc As WrpXDSbDocument) As XDSbDocument
 
         ' Clears the last-error fields on every call, including each per-entry call during a
-        ' submission. On failure it returns Nothing and leaves its own error recorded.
+        ' submission. On failure it records its own error and rethrows, ending the caller's call.
         Try
             _lastError = String.Empty
             _lastErrorCode = String.Empty
@@ -601,12 +597,12 @@ Public Class WrpX1V1XDSbManager
             _lastErrorDetail = ex.Detail
             _lastErrorReason = ex.Reason
 
-            Return Nothing
+            Throw
 
         Catch ex As Exception
             _lastError = ex.ToString
 
-            Return Nothing
+            Throw
         End Try
 
     End Function
@@ -1166,9 +1162,7 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In WrpXDSDocSet.DocumentEntries
-                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
-                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
-                objXDSDocumentSet.DocumentEntries.Add(objDoc)
+                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
             Next
 
             ' chiama il metodo: necessita che il sourceDocumentUniqueId sia presente nella lista delle entry
@@ -1222,9 +1216,7 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In WrpXDSDocSet.DocumentEntries
-                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
-                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
-                objXDSDocumentSet.DocumentEntries.Add(objDoc)
+                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
             Next
 
             ' trasforma l'oggetto
@@ -1279,9 +1271,7 @@ Public Class WrpX1V1XDSbManager
 
             ' aggiunge i documenti alla lista
             For Each wrpXDSbDocument As WrpXDSbDocument In WrpXDSDocSet.DocumentEntries
-                Dim objDoc As XDSbDocument = GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument)
-                If objDoc Is Nothing Then Throw New InvalidOperationException(_lastError)
-                objXDSDocumentSet.DocumentEntries.Add(objDoc)
+                objXDSDocumentSet.DocumentEntries.Add(GetXDSbDocumentFromWrpXDSbDocument(wrpXDSbDocument))
             Next
 
             ' A Nothing PatientIdentifier throws here and ends in the generic catch before the
