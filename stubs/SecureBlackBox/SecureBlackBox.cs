@@ -1,6 +1,6 @@
 /*
  * STAND-IN for the SecureBlackBox XML/XAdES signing library, which no package registry serves.
- * It holds only the types and members that 003_GarleTo/src/BlackBoxSignature.cs calls, written
+ * It holds only the types and members that GarleTo/BlackBoxSignature.cs calls, written
  * from those calls. The signing work is done with System.Security.Cryptography.Xml (an enveloped
  * RSA-SHA256 signature over the whole document, with the certificate as key info).
  * Licence: this stand-in accepts no key at all, so SetLicenseKey always refuses.

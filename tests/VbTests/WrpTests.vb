@@ -1,6 +1,6 @@
 Imports Eu.Teltaza.X1V1GatewayWrp
 
-''' <summary>The 001 Wrp classes against the gateway server stand-in.</summary>
+''' <summary>The EuTeltazaX1V1GatewayWrp Wrp classes against the gateway server stand-in.</summary>
 Public Class WrpTests
     Implements IClassFixture(Of GatewayFixture)
 
