@@ -38,11 +38,11 @@ namespace GarleTo
         /// <returns></returns>
         public static Stream GenerateStreamFromString(string s)
         {
-            var                                                             stream                                               = new MemoryStream();
+            var stream = new MemoryStream();
             // The writer is not disposed, because disposing a StreamWriter closes its stream; the
             // caller owns the returned stream and must dispose it, as SignDocument does with its
             // using block.
-            var                                                             writer                                               = new StreamWriter(stream);
+            var writer = new StreamWriter(stream);
             writer.Write(s);
             writer.Flush();
             // After writing, Position sits at the end, so a reader would see no data unless the
@@ -55,22 +55,22 @@ namespace GarleTo
         {
             SetLicense();
 
-            byte[]                                       encodedString;
+            byte[] encodedString;
 
-            // Creo una strignan in utf-8
+            // Creo una stringa in utf-8
             encodedString = Encoding.UTF8.GetBytes(xmlDocumentToSign);
             var msg       = Encoding.UTF8.GetString(encodedString);
 
-            var                                             author1                                                = new XmlDocument();
-            author1.LoadXml(msg);
+            var parsedDocument = new XmlDocument();
+            parsedDocument.LoadXml(msg);
 
 
             // A leading XML declaration is dropped, so the InnerXml given to the signing DOM
             // starts with the document content and names no encoding of its own.
-            if (author1.FirstChild.Name == "xml") author1.RemoveChild(author1.FirstChild);
+            if (parsedDocument.FirstChild.Name == "xml") parsedDocument.RemoveChild(parsedDocument.FirstChild);
 
-            var                                             document                                               = new TElXMLDOMDocument();
-            using (var stream = GenerateStreamFromString(author1.InnerXml))
+            var document = new TElXMLDOMDocument();
+            using (var stream = GenerateStreamFromString(parsedDocument.InnerXml))
             {
                 document.LoadFromStream(stream, "utf-8",true);
             }
@@ -78,8 +78,8 @@ namespace GarleTo
 
             // A single reference covers the whole document through the document element;
             // "rootReference" is the Id it carries in the signature.
-            var                                             refs                                                   = new TElXMLReferenceList();
-            var                                             root                                                   = new TElXMLReference();
+            var refs = new TElXMLReferenceList();
+            var root = new TElXMLReference();
             root.URINode           = document.DocumentElement;
             root.URI               = "#xpointer(/)";
             root.ID                = "rootReference";
@@ -87,7 +87,7 @@ namespace GarleTo
 
             // The enveloped transform leaves the Signature element out of the digest, because the
             // signature is saved inside the same document it signs.
-            var                                             transform                                              = new TElXMLEnvelopedSignatureTransform();
+            var transform = new TElXMLEnvelopedSignatureTransform();
 
             root.TransformChain.Add(transform);
             refs.Add(root);
@@ -107,17 +107,17 @@ namespace GarleTo
 
                     // IncludeKey puts this key info in the output, holding the certificate
                     // converted from the .NET certificate.
-                    var                                             kidata                                                 = new TElXMLKeyInfoX509Data(false);
-                    kidata.Certificate = new TElX509Certificate();
+                    var keyInfoData = new TElXMLKeyInfoX509Data(false);
+                    keyInfoData.Certificate = new TElX509Certificate();
 
-                    kidata.Certificate.FromX509Certificate2(certFirma);
+                    keyInfoData.Certificate.FromX509Certificate2(certFirma);
 
-                    ((TElXMLSigProcessor) signer).KeyData = kidata;
+                    ((TElXMLSigProcessor) signer).KeyData = keyInfoData;
 
                     // Generate builds the qualifying properties from the settings made before it,
                     // so version, policy qualifier, signing time and form must be set first. The
                     // signing time is the call moment in UTC.
-                    var                                             qualifier                                              = new TElXAdESSigner();
+                    var qualifier = new TElXAdESSigner();
                     signer.XAdESProcessor                = qualifier;
 
                     qualifier.XAdESVersion              = 3;
@@ -130,8 +130,8 @@ namespace GarleTo
                     qualifier.Generate();
 
                     qualifier.QualifyingProperties.XAdESPrefix           = "#default";
-                    kidata.IncludeDataParams    = 8;
-                    kidata.IncludeKeyValue      = false;
+                    keyInfoData.IncludeDataParams    = 8;
+                    keyInfoData.IncludeKeyValue      = false;
 
                     // Reference digests are computed before GenerateSignature signs the SignedInfo
                     // that holds them.
@@ -143,23 +143,23 @@ namespace GarleTo
                     // Save writes the signature into the document at this node. The variable is
                     // then pointed at the signature's own element, so its ParentNode is the
                     // element that received it.
-                    var                                             articoloNode                                           = root.URINode;
+                    var signatureNode = root.URINode;
                     try
                     {
                         signer.Signature.SignedInfo.SigPropRef.DigestMethod = 3;
-                        signer.Save(ref articoloNode);
+                        signer.Save(ref signatureNode);
 
-                        articoloNode = signer.Signature.XMLElement;
+                        signatureNode = signer.Signature.XMLElement;
 
                         // A deep copy goes into the named container and the original is removed.
                         // If the name isn't found, for example a container tag absent from the
                         // document, the signature stays where Save put it.
                         if (!string.IsNullOrEmpty(tagContainerForSign))
                         {
-                            if (articoloNode.ParentNode.FindNode(tagContainerForSign) != null)
+                            if (signatureNode.ParentNode.FindNode(tagContainerForSign) != null)
                             {
-                                articoloNode.ParentNode.FindNode(tagContainerForSign).AppendChild(articoloNode.CloneNode(true));
-                                articoloNode.ParentNode.RemoveChild(articoloNode);
+                                signatureNode.ParentNode.FindNode(tagContainerForSign).AppendChild(signatureNode.CloneNode(true));
+                                signatureNode.ParentNode.RemoveChild(signatureNode);
                             }
                         }
                         else
@@ -168,14 +168,14 @@ namespace GarleTo
                             // If either node is missing, the signature is left in place. Moving it
                             // keeps the digested content unchanged, because the enveloped
                             // transform excludes the Signature element.
-                            var nd = articoloNode.ParentNode.FindNode("legalAuthenticator");
-                            if (nd!=null)
+                            var legalAuthenticatorNode = signatureNode.ParentNode.FindNode("legalAuthenticator");
+                            if (legalAuthenticatorNode!=null)
                             {
-                                var assignedEntityNd = nd.FindNode("assignedEntity");
-                                if (assignedEntityNd!= null )
+                                var assignedEntityNode = legalAuthenticatorNode.FindNode("assignedEntity");
+                                if (assignedEntityNode!= null )
                                 {
-                                    articoloNode.ParentNode.FindNode("legalAuthenticator").InsertBefore(articoloNode.CloneNode(true), assignedEntityNd);
-                                    articoloNode.ParentNode.RemoveChild(articoloNode);
+                                    signatureNode.ParentNode.FindNode("legalAuthenticator").InsertBefore(signatureNode.CloneNode(true), assignedEntityNode);
+                                    signatureNode.ParentNode.RemoveChild(signatureNode);
                                 }
                             }
                         }
@@ -194,19 +194,19 @@ namespace GarleTo
             // The library DOM is parsed again with System.Xml so that a declaration with encoding
             // iso-8859-1 either replaces the existing one or is added first. The returned InnerXml
             // then starts with that declaration.
-            var test = new XmlDocument();
+            var outputDocument = new XmlDocument();
             
            
-            test.LoadXml(document.OuterXML);
-            var decl = test.CreateXmlDeclaration("1.0", null, null);
+            outputDocument.LoadXml(document.OuterXML);
+            var decl = outputDocument.CreateXmlDeclaration("1.0", null, null);
             decl.Encoding = "iso-8859-1";
 
 
-            if (test.FirstChild.Name == "xml")
-                test.ReplaceChild(decl, test.FirstChild);
+            if (outputDocument.FirstChild.Name == "xml")
+                outputDocument.ReplaceChild(decl, outputDocument.FirstChild);
             else
-                test.InsertBefore(decl, test.FirstChild);
-            return test.InnerXml;
+                outputDocument.InsertBefore(decl, outputDocument.FirstChild);
+            return outputDocument.InnerXml;
         }
 
         public static TElXMLDOMDocument LoadDocumentFromPath(string xmlDocumentToSign, X509Certificate2 certFirma, string tagContainerForSign,
@@ -214,7 +214,7 @@ namespace GarleTo
         {
             SetLicense();
 
-            // 3. Create a node containing an XML document to be signed.
+            // Create a node containing an XML document to be signed.
             var content  = new TElXMLDOMDocument();
 
             FileStream fs = null;
@@ -225,9 +225,8 @@ namespace GarleTo
                 // The file is opened read-only and decoded as ISO-8859-1 into a new library DOM.
                 content.LoadFromStream(fs, "iso-8859-1", true);
             }
-            catch (Exception ex)
+            catch
             {
-                String mess = ex.Message;
                 fs?.Close();
                 throw;
             }

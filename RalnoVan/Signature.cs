@@ -8,7 +8,7 @@ namespace RalnoVan
 {
     public class Signature
     {
-        public static unsafe string SignFile(string xmlPath, X509Certificate2 certificate)
+        public static string SignFile(string xmlPath, X509Certificate2 certificate)
         {
             return SignString(System.IO.File.ReadAllText(xmlPath), certificate);
         }
