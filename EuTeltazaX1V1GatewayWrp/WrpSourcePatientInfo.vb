@@ -280,8 +280,7 @@ End Class
     Public Property IDAssigningAuthority() As WrpAssigningAuthority
         Get
 
-            Dim a As New WrpAssigningAuthority(_PatientIdentifier.IDAssigningAuthority.NamespaceID, _PatientIdentifier.IDAssigningAuthority.UniversalID, _PatientIdentifier.IDAssigningAuthority.UniversalIDType)
-            Return a
+            Return New WrpAssigningAuthority(_PatientIdentifier.IDAssigningAuthority.NamespaceID, _PatientIdentifier.IDAssigningAuthority.UniversalID, _PatientIdentifier.IDAssigningAuthority.UniversalIDType)
         End Get
         Set(ByVal Value As WrpAssigningAuthority)
             ' Stores the wrapped authority of Value. A Nothing value throws

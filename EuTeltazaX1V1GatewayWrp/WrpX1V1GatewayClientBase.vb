@@ -230,11 +230,11 @@ Public Class WrpX1V1GatewayClientBase
             _lastErrorSubcode = String.Empty
             _lastErrorDetail = String.Empty
             _lastErrorReason = String.Empty
-            Dim Wrp As List(Of Eu.Teltaza.X1V1Gateway.X1V1GatewayClaim) = New List(Of Eu.Teltaza.X1V1Gateway.X1V1GatewayClaim)
+            Dim claims As List(Of Eu.Teltaza.X1V1Gateway.X1V1GatewayClaim) = New List(Of Eu.Teltaza.X1V1Gateway.X1V1GatewayClaim)
             For Each claim As WrpX1V1GatewayClaim In ClaimList
-                Wrp.Add(New Eu.Teltaza.X1V1Gateway.X1V1GatewayClaim(claim.URI, claim.WSID))
+                claims.Add(New Eu.Teltaza.X1V1Gateway.X1V1GatewayClaim(claim.URI, claim.WSID))
             Next
-            RetValue = _X1V1GatewayClientBase.RequestSecurityToken(Username, Password, Version, Wrp)
+            RetValue = _X1V1GatewayClientBase.RequestSecurityToken(Username, Password, Version, claims)
             SecTokResult = New WrpX1V1SecurityToken
             SecTokResult.X1V1SecurityToken = RetValue
             Return SecTokResult

@@ -453,17 +453,17 @@ Public Class WrpX1V1XDSbManager
 
             ' assegna la lista degli autori
             For Each xDSbAuthor As Eu.Teltaza.X1V1Gateway.XDSbAuthor In Doc.Authors
-                Dim wrpXDSbuthor As New WrpXDSbAuthor
-                wrpXDSbuthor.authorInstitution = xDSbAuthor.authorInstitution
-                wrpXDSbuthor.authorRole = xDSbAuthor.authorRole
-                wrpXDSbuthor.authorSpecialty = xDSbAuthor.authorSpecialty
-                wrpXDSbuthor.authorTelecommunication = xDSbAuthor.authorTelecommunication
-                wrpXDSbuthor.DomainId = xDSbAuthor.DomainId
-                wrpXDSbuthor.FamilyName = xDSbAuthor.FamilyName
-                wrpXDSbuthor.GivenName = xDSbAuthor.GivenName
-                wrpXDSbuthor.Id = xDSbAuthor.Id
+                Dim wrpAuthor As New WrpXDSbAuthor
+                wrpAuthor.authorInstitution = xDSbAuthor.authorInstitution
+                wrpAuthor.authorRole = xDSbAuthor.authorRole
+                wrpAuthor.authorSpecialty = xDSbAuthor.authorSpecialty
+                wrpAuthor.authorTelecommunication = xDSbAuthor.authorTelecommunication
+                wrpAuthor.DomainId = xDSbAuthor.DomainId
+                wrpAuthor.FamilyName = xDSbAuthor.FamilyName
+                wrpAuthor.GivenName = xDSbAuthor.GivenName
+                wrpAuthor.Id = xDSbAuthor.Id
                 ' aggiunge l'autore
-                wrpDoc.Authors.Add(wrpXDSbuthor)
+                wrpDoc.Authors.Add(wrpAuthor)
             Next
 
             ' assegna la data ed ora dell'operazione
@@ -649,19 +649,19 @@ Public Class WrpX1V1XDSbManager
 
                 ' prepara la lista degli autori
                 For Each xDSbAuthor As Eu.Teltaza.X1V1Gateway.XDSbAuthor In objDocument.Authors
-                    Dim wrpXDSbuthor As New WrpXDSbAuthor
+                    Dim wrpAuthor As New WrpXDSbAuthor
 
-                    wrpXDSbuthor.authorInstitution = xDSbAuthor.authorInstitution
-                    wrpXDSbuthor.authorRole = xDSbAuthor.authorRole
-                    wrpXDSbuthor.authorSpecialty = xDSbAuthor.authorSpecialty
-                    wrpXDSbuthor.authorTelecommunication = xDSbAuthor.authorTelecommunication
-                    wrpXDSbuthor.DomainId = xDSbAuthor.DomainId
-                    wrpXDSbuthor.FamilyName = xDSbAuthor.FamilyName
-                    wrpXDSbuthor.GivenName = xDSbAuthor.GivenName
-                    wrpXDSbuthor.Id = xDSbAuthor.Id
+                    wrpAuthor.authorInstitution = xDSbAuthor.authorInstitution
+                    wrpAuthor.authorRole = xDSbAuthor.authorRole
+                    wrpAuthor.authorSpecialty = xDSbAuthor.authorSpecialty
+                    wrpAuthor.authorTelecommunication = xDSbAuthor.authorTelecommunication
+                    wrpAuthor.DomainId = xDSbAuthor.DomainId
+                    wrpAuthor.FamilyName = xDSbAuthor.FamilyName
+                    wrpAuthor.GivenName = xDSbAuthor.GivenName
+                    wrpAuthor.Id = xDSbAuthor.Id
 
                     ' aggiunge l'autore
-                    wrpDocument.authors.Add(wrpXDSbuthor)
+                    wrpDocument.authors.Add(wrpAuthor)
                 Next
 
                 ' prepara la data ed ora dell'operazione
@@ -767,19 +767,19 @@ Public Class WrpX1V1XDSbManager
 
                 ' prepara la lista degli autori
                 For Each xDSbAuthor As Eu.Teltaza.X1V1Gateway.XDSbAuthor In objDocument.Authors
-                    Dim wrpXDSbuthor As New WrpXDSbAuthor
+                    Dim wrpAuthor As New WrpXDSbAuthor
 
-                    wrpXDSbuthor.authorInstitution = xDSbAuthor.authorInstitution
-                    wrpXDSbuthor.authorRole = xDSbAuthor.authorRole
-                    wrpXDSbuthor.authorSpecialty = xDSbAuthor.authorSpecialty
-                    wrpXDSbuthor.authorTelecommunication = xDSbAuthor.authorTelecommunication
-                    wrpXDSbuthor.DomainId = xDSbAuthor.DomainId
-                    wrpXDSbuthor.FamilyName = xDSbAuthor.FamilyName
-                    wrpXDSbuthor.GivenName = xDSbAuthor.GivenName
-                    wrpXDSbuthor.Id = xDSbAuthor.Id
+                    wrpAuthor.authorInstitution = xDSbAuthor.authorInstitution
+                    wrpAuthor.authorRole = xDSbAuthor.authorRole
+                    wrpAuthor.authorSpecialty = xDSbAuthor.authorSpecialty
+                    wrpAuthor.authorTelecommunication = xDSbAuthor.authorTelecommunication
+                    wrpAuthor.DomainId = xDSbAuthor.DomainId
+                    wrpAuthor.FamilyName = xDSbAuthor.FamilyName
+                    wrpAuthor.GivenName = xDSbAuthor.GivenName
+                    wrpAuthor.Id = xDSbAuthor.Id
 
                     ' aggiunge l'autore
-                    wrpDocument.authors.Add(wrpXDSbuthor)
+                    wrpDocument.authors.Add(wrpAuthor)
                 Next
 
                 ' prepara la data ed ora dell'operazione
@@ -929,19 +929,19 @@ Public Class WrpX1V1XDSbManager
 
             ' prepara la lista degli autori
             For Each xDSbAuthor As Eu.Teltaza.X1V1Gateway.XDSbAuthor In objDocument.Authors
-                Dim wrpXDSbuthor As New WrpXDSbAuthor
+                Dim wrpAuthor As New WrpXDSbAuthor
 
-                wrpXDSbuthor.authorInstitution = xDSbAuthor.authorInstitution
-                wrpXDSbuthor.authorRole = xDSbAuthor.authorRole
-                wrpXDSbuthor.authorSpecialty = xDSbAuthor.authorSpecialty
-                wrpXDSbuthor.authorTelecommunication = xDSbAuthor.authorTelecommunication
-                wrpXDSbuthor.DomainId = xDSbAuthor.DomainId
-                wrpXDSbuthor.FamilyName = xDSbAuthor.FamilyName
-                wrpXDSbuthor.GivenName = xDSbAuthor.GivenName
-                wrpXDSbuthor.Id = xDSbAuthor.Id
+                wrpAuthor.authorInstitution = xDSbAuthor.authorInstitution
+                wrpAuthor.authorRole = xDSbAuthor.authorRole
+                wrpAuthor.authorSpecialty = xDSbAuthor.authorSpecialty
+                wrpAuthor.authorTelecommunication = xDSbAuthor.authorTelecommunication
+                wrpAuthor.DomainId = xDSbAuthor.DomainId
+                wrpAuthor.FamilyName = xDSbAuthor.FamilyName
+                wrpAuthor.GivenName = xDSbAuthor.GivenName
+                wrpAuthor.Id = xDSbAuthor.Id
 
                 ' aggiunge l'autore
-                wrpDocument.authors.Add(wrpXDSbuthor)
+                wrpDocument.authors.Add(wrpAuthor)
             Next
 
             ' prepara la data ed ora dell'operazione

@@ -221,13 +221,13 @@ Public Class WrpXDSbDocument
     Public Sub SetFileStreamFromFullPath(fullPath As String)
 
         Try
-            Dim TempstreamReader As IO.FileStream = IO.File.OpenRead(fullPath)
+            Dim fileStream As IO.FileStream = IO.File.OpenRead(fullPath)
             ' VB array bounds are upper indexes, so Length - 1 gives exactly Length bytes. An
             ' empty file gives a zero-length array.
-            Dim BBB(TempstreamReader.Length - 1) As Byte
-            TempstreamReader.Read(BBB, 0, BBB.Length)
-            TempstreamReader.Close()
-            Me.SetFileByteStream(BBB)
+            Dim fileBytes(fileStream.Length - 1) As Byte
+            fileStream.Read(fileBytes, 0, fileBytes.Length)
+            fileStream.Close()
+            Me.SetFileByteStream(fileBytes)
         Catch ex As Exception
             Throw ex
 
@@ -239,10 +239,10 @@ Public Class WrpXDSbDocument
 
         Try
             ' File.Create overwrites an existing file at fullPath.
-            Using TempstreamReader As IO.FileStream = IO.File.Create(fullPath)
+            Using fileStream As IO.FileStream = IO.File.Create(fullPath)
                 ' The byte count comes from the same FileByteStream array. If no bytes were set,
                 ' reading Length throws NullReferenceException, and the file is closed all the same.
-                TempstreamReader.Write(Me.GetFileByteStream, 0, Me._XDSbDocument.FileByteStream.Length)
+                fileStream.Write(Me.GetFileByteStream, 0, Me._XDSbDocument.FileByteStream.Length)
             End Using
         Catch ex As Exception
             Throw ex
@@ -412,9 +412,9 @@ Public Class WrpXDSbDocument
         If Me._WrpMetadata.additionalSlots.ContainsKey(SlotName) Then
             Me._WrpMetadata.additionalSlots(SlotName).Add(SlotElementValue)
         Else
-            Dim LSTS As New List(Of String)
-            LSTS.Add(SlotElementValue)
-            Me.AddAdditionalSlot(SlotName, LSTS)
+            Dim slotValues As New List(Of String)
+            slotValues.Add(SlotElementValue)
+            Me.AddAdditionalSlot(SlotName, slotValues)
         End If
     End Sub
 
