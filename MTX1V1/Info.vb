@@ -173,37 +173,37 @@ Public Class Info
             Dim myFilter As XDSbStoredQueryFilter = New XDSbStoredQueryFilter
             myFilter.XDSDocumentEntryUniqueId = uniqueID
             'Risultato della query
-            Dim resultList As Eu.Teltaza.X1V1Gateway.XDSbDocumentMetadata
+            Dim documentMetadata As Eu.Teltaza.X1V1Gateway.XDSbDocumentMetadata
             'SECURITY TOKEN PER L'ACCESSO AL REPOSITORY
             Dim XDSbToken As New Eu.Teltaza.X1V1Gateway.X1V1SecurityToken
             'IL FIND DOCUMENTS è LEGATO AL TOKEN DELLO STORE QUERY
-            Dim manager1 As New Eu.Teltaza.X1V1Gateway.X1V1XDSbManager
-            ' GetDocuments must run before manager1 is set up, because the XDSbToken passed to it
-            ' is then handed to manager1 for the retrieve.
-            resultList = manager.GetDocuments(myFilter, XDSbToken)
+            Dim retrieveManager As New Eu.Teltaza.X1V1Gateway.X1V1XDSbManager
+            ' GetDocuments must run before retrieveManager is set up, because the XDSbToken passed to it
+            ' is then handed to retrieveManager for the retrieve.
+            documentMetadata = manager.GetDocuments(myFilter, XDSbToken)
             If Not XDSbToken Is Nothing Then
-                manager1.XDSbToken = XDSbToken
+                retrieveManager.XDSbToken = XDSbToken
             End If
 
 
-            If Not resultList Is Nothing Then
+            If Not documentMetadata Is Nothing Then
                 'IMPOSTO I VALORI PER IL RETRIEVE
-                manager1.WebServiceEndpoint.Url = urlRetrieveDocument
-                manager1.WebServiceEndpoint.Version = SoapVersion.Soap_v1_2
-                manager1.WebServiceEndpoint.SendTimeout = 60000
-                manager1.LogLevel_File = LoggingLevel.Error
-                manager1.SecurityEndpoint.Version = SoapVersion.Soap_v1_1
-                manager1.SecurityEndpoint.SendTimeout = 60000
-                manager1.SecurityEndpoint.Url = urlSecurity
+                retrieveManager.WebServiceEndpoint.Url = urlRetrieveDocument
+                retrieveManager.WebServiceEndpoint.Version = SoapVersion.Soap_v1_2
+                retrieveManager.WebServiceEndpoint.SendTimeout = 60000
+                retrieveManager.LogLevel_File = LoggingLevel.Error
+                retrieveManager.SecurityEndpoint.Version = SoapVersion.Soap_v1_1
+                retrieveManager.SecurityEndpoint.SendTimeout = 60000
+                retrieveManager.SecurityEndpoint.Url = urlSecurity
                 ' The retrieve manager asks for its own security token, so each call makes two
                 ' token requests with the same credentials.
-                Dim Retrievetoken = manager1.RequestSecurityToken(username, password, SAMLVersion.SAML_1_1)
-                manager1.SecurityToken = Retrievetoken
+                Dim retrieveToken = retrieveManager.RequestSecurityToken(username, password, SAMLVersion.SAML_1_1)
+                retrieveManager.SecurityToken = retrieveToken
                 'ESTRAGGO REPOSITORY UNIQUE ID
-                Dim repositoryid As String = resultList.RepositoryUniqueId
-                Dim documentid As String = resultList.XDSDocumentEntryUniqueId
+                Dim repositoryid As String = documentMetadata.RepositoryUniqueId
+                Dim documentid As String = documentMetadata.XDSDocumentEntryUniqueId
                 'RECUPERO IL DOCUMENTO
-                Dim documentRetrieve As Eu.Teltaza.X1V1Gateway.XDSbDocument = manager1.RetrieveDocumentSet(documentid, repositoryid)
+                Dim documentRetrieve As Eu.Teltaza.X1V1Gateway.XDSbDocument = retrieveManager.RetrieveDocumentSet(documentid, repositoryid)
                 ' The document goes back as Base64 so it can cross COM as a String. An empty
                 ' string means not found or failed, and LastError tells which.
                 getDocumento_repository = Convert.ToBase64String(documentRetrieve.FileByteStream)
@@ -433,10 +433,10 @@ Public Class Info
 
             'Preparo i parametri della sottoscrizione
 
-            Dim subsciptionPolicy As New X1V1SubscriptionPolicy
-            subsciptionPolicy.UserId = username
-            subsciptionPolicy.Role = "ME"
-            subsciptionPolicy.SourceId = "1.2.35.87"
+            Dim subscriptionPolicy As New X1V1SubscriptionPolicy
+            subscriptionPolicy.UserId = username
+            subscriptionPolicy.Role = "ME"
+            subscriptionPolicy.SourceId = "1.2.35.87"
             Dim codicefiscalePaziente = ""
             Dim filterExpression = "urn:uuid:4a5a1ce9-1539-432b-b9dc-0b14eb8242ae" 'Creata la metodica posso solo ricercare
             'Per ora facciamo solo ricerca. In un secondo tempo aggiungeremo una seconda sottoscrizione per il paziente in particolare, e non per gli atrtifatti per cui è autore
@@ -449,7 +449,7 @@ Public Class Info
 
             ' The patient id is passed empty, and the filter ties notices to documents whose
             ' health provider is the logged-in user.
-            myUnsubscribeId = manager.SubscribeRequest(codicefiscalePaziente, Eu.Teltaza.X1V1Gateway.DSUBTopicExpression.NewDocument, xFilter, filterExpression, subsciptionPolicy, Nothing)
+            myUnsubscribeId = manager.SubscribeRequest(codicefiscalePaziente, Eu.Teltaza.X1V1Gateway.DSUBTopicExpression.NewDocument, xFilter, filterExpression, subscriptionPolicy, Nothing)
 
             'Se la risposta non è una stringa vuota allora tutto è andato a buon fine. Ora ricaviamo anche l'Id della sottoscrizione:
             If myUnsubscribeId <> "" Then
@@ -532,7 +532,7 @@ Public Class Info
     ''' earlier call's error. Both endpoints here use SOAP 1.1.
     ''' </summary>
     Public Function soapRequest(urlSecurity As String, urlService As String, username As String, password As String, XMLMessage As String, Action As String, TimeoutSec As String) As String
-        Dim myReponse = ""
+        Dim myResponse = ""
         Try
             Dim manager As New Eu.Teltaza.X1V1Gateway.X1V1GatewayClientBase
             manager.WebServiceEndpoint.Url = urlService
@@ -548,7 +548,7 @@ Public Class Info
             Dim token = manager.RequestSecurityToken(username, password, SAMLVersion.SAML_1_1)
 
             manager.SecurityToken = token
-            myReponse = manager.X1V1SoapRequest(XMLMessage, Action)
+            myResponse = manager.X1V1SoapRequest(XMLMessage, Action)
         Catch ex As Exception
             If TypeOf ex Is Eu.Teltaza.X1V1Gateway.X1V1GatewayException Then
                 Dim x1V1ex As Eu.Teltaza.X1V1Gateway.X1V1GatewayException = ex
@@ -561,7 +561,7 @@ Public Class Info
             End If
         End Try
 
-        soapRequest = myReponse
+        soapRequest = myResponse
     End Function
 
     ''' <summary>
