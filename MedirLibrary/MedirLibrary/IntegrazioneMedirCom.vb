@@ -37,7 +37,7 @@ Namespace MedirLibrary
 #End Region
 
 
-#Region "Propriet\"
+#Region "Proprietà"
 
         ''' <summary>
         ''' This value is copied into ErrorsManager and SosepeSecurity only inside Initialize, so
@@ -162,8 +162,7 @@ Namespace MedirLibrary
         ''' </summary>
         Public Function FormatCDA2(ByVal cda2 As String, ByVal xslPath As String) As String
             Dim xsl As String = System.IO.File.ReadAllText(xslPath)
-            Dim o As String = UtilityDocumenti.FormatCDA2(cda2, xsl)
-            Return o
+            Return UtilityDocumenti.FormatCDA2(cda2, xsl)
         End Function
 
         ''' <summary>
@@ -273,8 +272,7 @@ Namespace MedirLibrary
             documentoCda2.XmlResolver = Nothing
             Dim iso_8859_1 As Encoding = Encoding.GetEncoding("iso-8859-1")
             documentoCda2.Load(pathDocumento)
-            Dim str As String = documentoCda2.InnerXml
-            Dim byteContesto As Byte() = iso_8859_1.GetBytes(str)
+            Dim byteContesto As Byte() = iso_8859_1.GetBytes(documentoCda2.InnerXml)
 
             Return DocumentRepositoryInterface.InviaDocumento(sicurezza, _errors, byteContesto, codiceFiscaleMedico, oidMedico, servicesConfiguration)
         End Function

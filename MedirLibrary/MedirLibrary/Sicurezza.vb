@@ -18,7 +18,7 @@ Module Sicurezza
     Public certificatoServer As X509Certificate2
     Public certificatoSecurity As X509Certificate2
     Private mmfInstance As New MMF
-    Private xc2e As New X509Certificate2Extension
+    Private certificateExtension As New X509Certificate2Extension
     ''' <summary>
     ''' Processo che carica i certificati di firma e sicurezza necessari per la comunicazione con il server MEDIR
     ''' </summary>
@@ -62,16 +62,16 @@ Module Sicurezza
         Dim x509Certificates As X509Certificate2Collection = certStore.Certificates
 
         ' Seleziona il certificato in base alle proprietà necessarie
-        Dim _move As String = "Seleziona un certificato"
+        Dim selectionMessage As String = "Seleziona un certificato"
 
         'usage flags 
         Dim _keyUsage As X509KeyUsageFlags
         If enTipoCertificato = enTipoCertificato.Autenticazione Then
             _keyUsage = X509KeyUsageFlags.DigitalSignature
-            _move = "Seleziona il certificato di autenticazione (Integrazione MEDIR Sardegna)"
+            selectionMessage = "Seleziona il certificato di autenticazione (Integrazione MEDIR Sardegna)"
         Else
             _keyUsage = X509KeyUsageFlags.NonRepudiation
-            _move = "Seleziona il certificato di firma (Integrazione MEDIR Sardegna)"
+            selectionMessage = "Seleziona il certificato di firma (Integrazione MEDIR Sardegna)"
         End If
 
         'optional parameter for trova by key usage 
@@ -80,7 +80,7 @@ Module Sicurezza
 
         ' Visualizza finestre di dialogo e lascia selezionare all'utente
         Dim selCertificates As X509Certificate2Collection = X509Certificate2UI.SelectFromCollection(x509Certificates, "Certificati", _
-                                                                _move, X509SelectionFlag.SingleSelection)
+                                                                selectionMessage, X509SelectionFlag.SingleSelection)
 
         ' Restituive certificato selezionato
         If selCertificates.Count > 0 Then
@@ -88,7 +88,7 @@ Module Sicurezza
             iter.MoveNext()
             cert = iter.Current
 
-            xc2e.SetPinForPrivateKey(cert, pin)
+            certificateExtension.SetPinForPrivateKey(cert, pin)
         Else
             cert = Nothing
         End If
@@ -328,8 +328,6 @@ Friend Class SosepeSecurity
             Else
                 Millennium.Security.X509Certificate2Extension.SetPinForPrivateKey(myCert, certPin)
             End If
-        Else
-            myCert.GetHashCode()
         End If
     End Sub
 

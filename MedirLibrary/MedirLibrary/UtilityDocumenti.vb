@@ -370,8 +370,7 @@ Namespace MedirLibrary
         ''' </summary>
         Friend Function FormatCDA2(ByVal cda2 As String, ByVal xsl As String) As String
             Dim convertito As String = TransformXml(cda2, xsl)
-            Dim HTML As String = "<html><head><title></title></head><body>" & convertito & "</body></html>"
-            Return HTML
+            Return "<html><head><title></title></head><body>" & convertito & "</body></html>"
         End Function
         Private Function TransformXml(ByVal xml As String, ByVal xslt As String) As String
             If [String].IsNullOrEmpty(xml) Then Throw New ArgumentException("Param cannot be null or empty", "xml")
@@ -380,12 +379,11 @@ Namespace MedirLibrary
             Dim srXsl As New StringReader(xslt)
             Dim srXml As New StringReader(xml)
 
-            ' Despite the names, xmlr reads the stylesheet and xmlw reads the document.
-            Dim xmlr As New XmlTextReader(srXsl)
-            Dim xmlw As New XmlTextReader(srXml)
+            Dim xslReader As New XmlTextReader(srXsl)
+            Dim xmlReader As New XmlTextReader(srXml)
             ' With no resolver, neither reader fetches external DTDs or entities.
-            xmlr.XmlResolver = Nothing
-            xmlw.XmlResolver = Nothing
+            xslReader.XmlResolver = Nothing
+            xmlReader.XmlResolver = Nothing
 
             Dim sw As New StringWriter()
             Dim xmlWr As New XmlTextWriter(sw)
@@ -394,8 +392,8 @@ Namespace MedirLibrary
             ' Each catch rethrows the original exception, so callers see load and transform errors
             ' unchanged.
             Try
-                xslCompiledTransform.Load(xmlr)
-                xslCompiledTransform.Transform(xmlw, xmlWr)
+                xslCompiledTransform.Load(xslReader)
+                xslCompiledTransform.Transform(xmlReader, xmlWr)
             Catch xmlException As XmlException
                 Throw
             Catch xsltException As XsltException

@@ -39,20 +39,20 @@ Friend Module DocumentRegistryManagerInterface
                 documentRegistryManager.Credentials.ClientCertificate.Certificate = sicurezza.certificatoCNS
 
                 Try
-                    Dim GMCDreq As DocumentRegistryManager.GetMetadataClinicalDocumentRequest
-                    Dim GMCDres As DocumentRegistryManager.GetMetadataClinicalDocumentResponse
+                    Dim metadataRequest As DocumentRegistryManager.GetMetadataClinicalDocumentRequest
+                    Dim metadataResponse As DocumentRegistryManager.GetMetadataClinicalDocumentResponse
 
                     Dim localChannel As DocumentRegistryManager.DocumentRegistryPortType = documentRegistryManager.CreateChannel()
 
-                    GMCDreq = New DocumentRegistryManager.GetMetadataClinicalDocumentRequest
+                    metadataRequest = New DocumentRegistryManager.GetMetadataClinicalDocumentRequest
                     ' The metadata request carries an empty string as its body.
-                    GMCDreq.GetMetadataClinicalDocumentRequest1 = ""
-                    GMCDres = localChannel.GetMetadataClinicalDocument(GMCDreq)
+                    metadataRequest.GetMetadataClinicalDocumentRequest1 = ""
+                    metadataResponse = localChannel.GetMetadataClinicalDocument(metadataRequest)
 
-                    If Not GMCDres Is Nothing Then
+                    If Not metadataResponse Is Nothing Then
                         ' A response without AdhocQueryResponse throws here and is logged, so the
                         ' function returns Nothing.
-                        Return GMCDres.AdhocQueryResponse.totalResultCount
+                        Return metadataResponse.AdhocQueryResponse.totalResultCount
                     Else
                         Return Nothing
                     End If
@@ -331,7 +331,7 @@ Friend Module DocumentRegistryManagerInterface
         End If
 
         Dim ext As New X509Certificate2Extension
-        Dim WfCNS As New frmWait2aCNS
+        Dim waitCnsForm As New frmWait2aCNS
         Dim PinSoSePe As New frmPinSoSePe
 
         Try
@@ -344,11 +344,11 @@ Friend Module DocumentRegistryManagerInterface
 
 
                 ' Blocks until the card dialog is closed, and its Tag reports the outcome.
-                WfCNS.ShowDialog()
+                waitCnsForm.ShowDialog()
 
                 ' Option Compare Text makes this comparison case-insensitive, like the
                 ' asterisk-mask check and the PIN dialog check.
-                If WfCNS.Tag = "OK" Then
+                If waitCnsForm.Tag = "OK" Then
 
                     Dim cs As X509Certificate2 = Millennium.Security.CertificateManager.GetCertificateWithGui(Millennium.Security.enTipoCertificato.Cns)
 
@@ -545,7 +545,7 @@ Friend Module DocumentRegistryManagerInterface
             errors.SetErrors("Si è verificato un errore in RecuperaDocumenti (Init): " & ex.Message)
         End Try
 
-        WfCNS.Dispose()
+        waitCnsForm.Dispose()
         PinSoSePe.Dispose()
         Return i
 

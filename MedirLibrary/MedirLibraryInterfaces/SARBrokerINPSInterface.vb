@@ -74,7 +74,7 @@ Friend Module SARBrokerINPSInterface
                 SARBrokerINPSManagerChannelFactory.Credentials.ClientCertificate.Certificate = sicurezza.certificatoCNS
 
                 Try
-                    step_ = "pre.SARBrokerINPSManagerChannel" : Dim aaa As SARBrokerINPSPortType = SARBrokerINPSManagerChannelFactory.CreateChannel()
+                    step_ = "pre.SARBrokerINPSManagerChannel" : Dim channel As SARBrokerINPSPortType = SARBrokerINPSManagerChannelFactory.CreateChannel()
 
                     step_ = "pre.Redattore" : Dim redattore As New redattore
                     redattore.codiceFiscale = medCDF
@@ -131,7 +131,7 @@ Friend Module SARBrokerINPSInterface
                     step_ = "pre.Malattia.11" : crt.agevolazioni = crtAgz
 
                     step_ = "pre.Request" : Dim request As New InviaMalattiaRequest(redattore, lav, ind, rep, crt)
-                    step_ = "pre.InviaMalattia redattore " & medCDF : Dim response As InviaMalattiaResponse = aaa.InviaMalattia(request)
+                    step_ = "pre.InviaMalattia redattore " & medCDF : Dim response As InviaMalattiaResponse = channel.InviaMalattia(request)
                     step_ = "post.InviaMalattia"
                     ' Defaults to "KO", so any branch that does not overwrite these reports a
                     ' failure.
@@ -226,7 +226,7 @@ Friend Module SARBrokerINPSInterface
                 SARBrokerINPSManagerChannelFactory.Credentials.ClientCertificate.Certificate = sicurezza.certificatoCNS
 
                 Try
-                    step_ = "pre.SARBrokerINPSManagerChannel" : Dim aaa As SARBrokerINPSPortType = SARBrokerINPSManagerChannelFactory.CreateChannel()
+                    step_ = "pre.SARBrokerINPSManagerChannel" : Dim channel As SARBrokerINPSPortType = SARBrokerINPSManagerChannelFactory.CreateChannel()
                     step_ = "pre.Request" : Dim redattore As New redattore
                     redattore.codiceFiscale = medCDF
                     redattore.codiceAsl = medASL
@@ -236,7 +236,7 @@ Friend Module SARBrokerINPSInterface
                     ' The cancel request carries only the doctor, the worker and the certificate
                     ' id.
                     Dim request As New AnnullaMalattiaRequest(redattore, lav, crtIDs)
-                    step_ = "pre.AnnullaMalattia" : Dim response As AnnullaMalattiaResponse = aaa.AnnullaMalattia(request)
+                    step_ = "pre.AnnullaMalattia" : Dim response As AnnullaMalattiaResponse = channel.AnnullaMalattia(request)
                     step_ = "post.AnnullaMalattia"
                     result(0) = "KO" : result(1) = "Errore generico"
                     If Not response Is Nothing Then

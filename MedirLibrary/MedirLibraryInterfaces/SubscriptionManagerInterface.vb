@@ -50,10 +50,7 @@ Module SubscriptionManagerInterface
                     Next
 
                     ' restituisce i dati letti
-                    Dim ris1 As New Collection
-
-                    ris1 = risultato
-                    Return ris1
+                    Return risultato
                 Catch ex As Exception
                     If TypeOf (ex.InnerException) Is System.ServiceModel.FaultException Then
                         proxy.Abort()
