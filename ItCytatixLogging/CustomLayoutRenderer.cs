@@ -19,12 +19,11 @@ namespace It.Cytatix.Logging
         {
             try
             {
-                string key;
-                key = GetData(logEvent);
-                if (!string.IsNullOrEmpty(key))
+                string data = GetData(logEvent);
+                if (!string.IsNullOrEmpty(data))
                 {
                     if (addXmlTags) builder.Append(string.Format("|{0}:", this.name));
-                    builder.Append(key);
+                    builder.Append(data);
                 }  
             }
             catch { }

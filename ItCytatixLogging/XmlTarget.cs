@@ -74,7 +74,7 @@ namespace It.Cytatix.Logging
             base.ArchiveAboveSize = -1;
 
             long bytesToWriteSize;
-            string newRealFilePath, tmp;
+            string newRealFilePath, extension;
             lock (this)
             {
                 try
@@ -99,7 +99,7 @@ namespace It.Cytatix.Logging
 
                                 while (true)
                                 {
-                                    tmp = Path.GetExtension(newRealFilePath);
+                                    extension = Path.GetExtension(newRealFilePath);
                                     try
                                     {
                                         File.Move(this._realFilePath, newRealFilePath);
@@ -112,8 +112,8 @@ namespace It.Cytatix.Logging
                                     catch when (File.Exists(newRealFilePath))
                                     {
                                         // only a name already taken by an archive is retried under a new name
-                                        if (tmp != "")
-                                            newRealFilePath = newRealFilePath.Replace(tmp, "_" + tmp);
+                                        if (extension != "")
+                                            newRealFilePath = newRealFilePath.Replace(extension, "_" + extension);
                                         else
                                             newRealFilePath += "_";
                                     }
