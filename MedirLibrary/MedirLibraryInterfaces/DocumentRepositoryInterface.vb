@@ -20,7 +20,7 @@ Namespace MedirLibraryInterfaces
             'In questa funzione si prepara il documento e si effettua la firma tramite la black box
             Try
                 Dim docPreFirma As New Xml.XmlDocument
-                Dim xmlInput As String = ""
+                Dim signedDocument As String = ""
                 Dim sr As New IO.StreamReader(pathDocumentoDaFirmare)
                 Dim stringdoc As String = sr.ReadToEnd
                 sr.Close()
@@ -34,10 +34,10 @@ Namespace MedirLibraryInterfaces
                 docPreFirma.LoadXml(stringdoc)
 
                 '1. Resetta il Xml da eventuali attributi primo di firmare
-                Dim subrTemplate As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(docPreFirma.InnerXml))
+                Dim templateReader As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(docPreFirma.InnerXml))
                 Dim docSignInput As XmlDocument = New XmlDocument()
                 docSignInput.PreserveWhitespace = True
-                docSignInput.Load(subrTemplate)
+                docSignInput.Load(templateReader)
 
                 '2. Crea o sovrascrive la dichiarazione tipo di encoding
                 Dim newDeclaration As XmlDeclaration = docSignInput.CreateXmlDeclaration("1.0", Nothing, Nothing)
@@ -66,19 +66,19 @@ Namespace MedirLibraryInterfaces
 
                 '4. aggiunta tipologia di firma
                 'si aggiunge come figlio di legalAuthenticator
-                Dim nodeAttr1 As XmlAttribute = docSignInput.CreateAttribute("code")
-                nodeAttr1.Value = "S"
+                Dim codeAttribute As XmlAttribute = docSignInput.CreateAttribute("code")
+                codeAttribute.Value = "S"
                 Dim codeChildNode As XmlNode = docSignInput.CreateNode(XmlNodeType.Element, "signatureCode", "")
-                codeChildNode.Attributes.Append(nodeAttr1)
+                codeChildNode.Attributes.Append(codeAttribute)
                 ' signatureCode goes straight after time, so the children start with time,
                 ' signatureCode.
                 docSignInput.DocumentElement.GetElementsByTagName("legalAuthenticator")(0).InsertAfter(codeChildNode, nodetimestamp)
 
                 '5. Effettua la firma del documento tramite la black box
-                xmlInput = GarleTo.BlackBoxSignature.SignDocument(Replace(docSignInput.InnerXml, "xmlns=""""", "", , , CompareMethod.Text), certFirma, "")
+                signedDocument = GarleTo.BlackBoxSignature.SignDocument(Replace(docSignInput.InnerXml, "xmlns=""""", "", , , CompareMethod.Text), certFirma, "")
 
                 '7. Crea il documento Xml in memoria e lo formatta in modo da eliminare eventuali spazi/caratteri a capo aggiuntivi
-                Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(xmlInput))
+                Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(signedDocument))
                 Dim docOutputXml As XmlDocument = New XmlDocument()
                 docOutputXml.PreserveWhitespace = True
                 docOutputXml.Load(readerOutput)
@@ -86,7 +86,7 @@ Namespace MedirLibraryInterfaces
                 '8. Salva il documento
                 docOutputXml.Save(pathDocumentoFirmato)
 
-                Return xmlInput
+                Return signedDocument
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
                 Return Nothing
@@ -104,7 +104,7 @@ Namespace MedirLibraryInterfaces
             'In questa funzione si prepara il documento e si effettua la firma tramite la black box
             Try
                 Dim docPreFirma As New Xml.XmlDocument
-                Dim xmlInput As String = ""
+                Dim signedDocument As String = ""
                 Dim sr As New IO.StreamReader(pathDocumentoDaFirmare)
                 Dim stringdoc As String = sr.ReadToEnd
                 sr.Close()
@@ -114,9 +114,9 @@ Namespace MedirLibraryInterfaces
                 docPreFirma.LoadXml(stringdoc)
 
                 '1. Resetta il Xml da eventuali attributi primo di firmare
-                Dim subrTemplate As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(docPreFirma.InnerXml))
+                Dim templateReader As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(docPreFirma.InnerXml))
                 Dim docSignInput As XmlDocument = New XmlDocument()
-                docSignInput.Load(subrTemplate)
+                docSignInput.Load(templateReader)
 
                 '2. Crea o sovrascrive la dichiarazione tipo di encoding
                 Dim newDeclaration As XmlDeclaration = docSignInput.CreateXmlDeclaration("1.0", Nothing, Nothing)
@@ -128,10 +128,10 @@ Namespace MedirLibraryInterfaces
                 End If
 
                 '5. Effettua la firma del documento tramite la black box
-                xmlInput = GarleTo.BlackBoxSignature.SignDocument(Replace(docSignInput.InnerXml, "xmlns=""""", "", , , CompareMethod.Text), certFirma, "MedicalRequestor")
+                signedDocument = GarleTo.BlackBoxSignature.SignDocument(Replace(docSignInput.InnerXml, "xmlns=""""", "", , , CompareMethod.Text), certFirma, "MedicalRequestor")
 
                 '7. Crea il documento Xml in memoria e lo formatta in modo da eliminare eventuali spazi/caratteri a capo aggiuntivi
-                Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(xmlInput))
+                Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(signedDocument))
                 Dim docOutputXml As XmlDocument = New XmlDocument()
                 docOutputXml.PreserveWhitespace = True
                 docOutputXml.Load(readerOutput)
@@ -139,7 +139,7 @@ Namespace MedirLibraryInterfaces
                 '8. Salva il documento
                 docOutputXml.Save(pathDocumentoFirmato)
 
-                Return xmlInput
+                Return signedDocument
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
                 Return Nothing
@@ -156,7 +156,7 @@ Namespace MedirLibraryInterfaces
             'FUNZIONE DI FIRMA RICETTA
             Try
                 Dim docPreFirma As New Xml.XmlDocument
-                Dim xmlInput As String = ""
+                Dim signedDocument As String = ""
                 Dim sr As New IO.StreamReader(pathDocumentoDaFirmare)
                 Dim stringdoc As String = sr.ReadToEnd
                 sr.Close()
@@ -168,10 +168,10 @@ Namespace MedirLibraryInterfaces
                 docPreFirma.LoadXml(stringdoc)
 
                 '1. Resetta il Xml da eventuali attributi primo di firmare
-                Dim subrTemplate As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(docPreFirma.InnerXml))
+                Dim templateReader As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(docPreFirma.InnerXml))
                 Dim docSignInput As XmlDocument = New XmlDocument()
                 docSignInput.PreserveWhitespace = True
-                docSignInput.Load(subrTemplate)
+                docSignInput.Load(templateReader)
 
                 '2. Crea o sovrascrive la dichiarazione tipo di encoding
                 Dim newDeclaration As XmlDeclaration = docSignInput.CreateXmlDeclaration("1.0", Nothing, Nothing)
@@ -192,10 +192,10 @@ Namespace MedirLibraryInterfaces
 
                 '4. aggiunta tipologia di firma
                 'si aggiunge come figlio di legalAuthenticator
-                Dim nodeAttr1 As XmlAttribute = docSignInput.CreateAttribute("code")
-                nodeAttr1.Value = "S"
+                Dim codeAttribute As XmlAttribute = docSignInput.CreateAttribute("code")
+                codeAttribute.Value = "S"
                 Dim codeChildNode As XmlNode = docSignInput.CreateNode(XmlNodeType.Element, "signatureCode", "")
-                codeChildNode.Attributes.Append(nodeAttr1)
+                codeChildNode.Attributes.Append(codeAttribute)
                 docSignInput.DocumentElement.GetElementsByTagName("legalAuthenticator")(0).InsertAfter(codeChildNode, nodetimestamp)
 
                 '4. Inserisce i tag di firma vuoti nel Xml
@@ -209,10 +209,10 @@ Namespace MedirLibraryInterfaces
                 ' then the original children.
                 docSignInput.DocumentElement.GetElementsByTagName("legalAuthenticator")(0).InsertAfter(nodeElementSigner, codeChildNode)
                 '5. Effettua la firma del documento tramite la libreria Torviria
-                xmlInput = RalnoVan.Signature.SignString(Replace(docSignInput.InnerXml, "xmlns=""""", "", , , CompareMethod.Text), certFirma)
+                signedDocument = RalnoVan.Signature.SignString(Replace(docSignInput.InnerXml, "xmlns=""""", "", , , CompareMethod.Text), certFirma)
 
                 '7. Crea il documento Xml in memoria e lo formatta in modo da eliminare eventuali spazi/caratteri a capo aggiuntivi
-                Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(xmlInput))
+                Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(signedDocument))
                 Dim docOutputXml As XmlDocument = New XmlDocument()
                 docOutputXml.PreserveWhitespace = True
                 docOutputXml.Load(readerOutput)
@@ -220,7 +220,7 @@ Namespace MedirLibraryInterfaces
                 '8. Salva il documento
                 docOutputXml.Save(pathDocumentoFirmato)
 
-                Return xmlInput
+                Return signedDocument
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
                 Return Nothing
@@ -237,7 +237,7 @@ Namespace MedirLibraryInterfaces
             'FUNZIONE DI FIRMA ASSUNZIONE
             Try
                 Dim docPreFirma As New Xml.XmlDocument
-                Dim xmlInput As String = ""
+                Dim signedDocument As String = ""
                 Dim sr As New IO.StreamReader(pathDocumentoDaFirmare)
                 Dim stringdoc As String = sr.ReadToEnd
                 sr.Close()
@@ -247,9 +247,9 @@ Namespace MedirLibraryInterfaces
                 docPreFirma.LoadXml(stringdoc)
 
                 '1. Resetta il Xml da eventuali attributi primo di firmare
-                Dim subrTemplate As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(docPreFirma.InnerXml))
+                Dim templateReader As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(docPreFirma.InnerXml))
                 Dim docSignInput As XmlDocument = New XmlDocument()
-                docSignInput.Load(subrTemplate)
+                docSignInput.Load(templateReader)
 
                 '2. Crea o sovrascrive la dichiarazione tipo di encoding
                 Dim newDeclaration As XmlDeclaration = docSignInput.CreateXmlDeclaration("1.0", Nothing, Nothing)
@@ -267,10 +267,10 @@ Namespace MedirLibraryInterfaces
                 Dim nodeElementSigner As XmlNode = docSignInput.ImportNode(xmlTagsSign.FirstChild, True)
                 docSignInput.DocumentElement.GetElementsByTagName("MedicalRequestor")(0).AppendChild(nodeElementSigner)
                 '5. Effettua la firma del documento tramite la libreria Torviria
-                xmlInput = RalnoVan.Signature.SignString(Replace(docSignInput.InnerXml, "xmlns=""""", "", , , CompareMethod.Text), certFirma)
+                signedDocument = RalnoVan.Signature.SignString(Replace(docSignInput.InnerXml, "xmlns=""""", "", , , CompareMethod.Text), certFirma)
 
                 '7. Crea il documento Xml in memoria e lo formatta in modo da eliminare eventuali spazi/caratteri a capo aggiuntivi
-                Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(xmlInput))
+                Dim readerOutput As XmlReader = System.Xml.XmlReader.Create(New IO.StringReader(signedDocument))
                 Dim docOutputXml As XmlDocument = New XmlDocument()
                 docOutputXml.PreserveWhitespace = True
                 docOutputXml.Load(readerOutput)
@@ -278,7 +278,7 @@ Namespace MedirLibraryInterfaces
                 '8. Salva il documento
                 docOutputXml.Save(pathDocumentoFirmato)
 
-                Return xmlInput
+                Return signedDocument
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
                 Return Nothing

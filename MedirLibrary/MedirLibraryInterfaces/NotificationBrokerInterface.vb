@@ -54,7 +54,7 @@ Namespace MedirLibraryInterfaces
                         response = channel.GetNotifications(request)
                         ' Returns without setting errors, so a Nothing result does not always mean
                         ' an error was recorded.
-                        If response Is Nothing = True Then
+                        If response Is Nothing Then
                             Return Nothing
                         End If
                         For Each item As NotificationBroker.NotificationMessage In response.NotificationMessages
@@ -84,9 +84,8 @@ Namespace MedirLibraryInterfaces
                                     ' Each field falls back to "" when its element is absent, so
                                     ' the later Contains and Replace calls never see Nothing here.
                                     objItem.PrescriptionId = _
-                                        CType(myXml.SelectSingleNode("//hl7:EventoSanitario" & _
-                                        "//hl7:documentUniqueID", manager).InnerText,  _
-                                        System.String)
+                                        myXml.SelectSingleNode("//hl7:EventoSanitario" & _
+                                        "//hl7:documentUniqueID", manager).InnerText
                                 Else
                                     objItem.PrescriptionId = ""
                                 End If
@@ -95,9 +94,8 @@ Namespace MedirLibraryInterfaces
                                 If myXml.SelectSingleNode("//hl7:EventoSanitario" & _
                                         "//hl7:repositoryUniqueID", manager) IsNot Nothing Then
                                     objItem.RepositoryId = _
-                                        CType(myXml.SelectSingleNode("//hl7:EventoSanitario" & _
-                                        "//hl7:repositoryUniqueID", manager).InnerText,  _
-                                        System.String)
+                                        myXml.SelectSingleNode("//hl7:EventoSanitario" & _
+                                        "//hl7:repositoryUniqueID", manager).InnerText
                                 Else
                                     objItem.RepositoryId = ""
                                 End If
@@ -108,8 +106,7 @@ Namespace MedirLibraryInterfaces
                                     ' Only the leading code-system prefix is removed, leaving the
                                     ' bare class code.
                                     objItem.TipoDocumento = _
-                                        CType(myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:classCode", manager).InnerText,  _
-                                        System.String).Replace("2.16.840.1.113883.6.1.", "")
+                                        myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:classCode", manager).InnerText.Replace("2.16.840.1.113883.6.1.", "")
                                 Else
                                     objItem.TipoDocumento = ""
                                 End If
@@ -117,16 +114,14 @@ Namespace MedirLibraryInterfaces
                                 ' data di creazione del documento
                                 If myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:creationTime", manager) IsNot Nothing Then
                                     objItem.DataCreazione = _
-                                        CType(myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:creationTime", manager).InnerText,  _
-                                        System.String)
+                                        myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:creationTime", manager).InnerText
                                 Else
                                     objItem.DataCreazione = ""
                                 End If
                                 offsetSection = "5.documentStatus"
                                 If myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:documentStatus", manager) IsNot Nothing Then
                                     objItem.StatoDocumento = _
-                                        CType(myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:documentStatus", manager).InnerText,  _
-                                        System.String)
+                                        myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:documentStatus", manager).InnerText
                                 Else
                                     objItem.StatoDocumento = ""
                                 End If
@@ -140,7 +135,7 @@ Namespace MedirLibraryInterfaces
                                 ' ItemNotifica's default when the element is absent.
                                 If node IsNot Nothing Then
                                     ' For example, "2.16.840.1.113883.5.25.R" becomes "R".
-                                    objItem.VisibilitaDocumento = node.InnerText.Replace("2.16.840.1.113883.5.25." & "", String.Empty)
+                                    objItem.VisibilitaDocumento = node.InnerText.Replace("2.16.840.1.113883.5.25.", String.Empty)
                                 End If
                                 offsetSection = "6.patientId"
                                 ' informazioni da inserire nel documento
@@ -149,8 +144,7 @@ Namespace MedirLibraryInterfaces
                                     ' querying patient identity, so stripping it here leaves the
                                     ' plain code.
                                     objItem.PatientId = _
-                                    CType(myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:patientId", manager).InnerText,  _
-                                    System.String).Replace("2.16.840.1.113883.2.9.4.3.2.", "")
+                                    myXml.SelectSingleNode("//hl7:EventoSanitario//hl7:patientId", manager).InnerText.Replace("2.16.840.1.113883.2.9.4.3.2.", "")
                                 Else
                                     objItem.PatientId = ""
                                 End If
@@ -165,9 +159,8 @@ Namespace MedirLibraryInterfaces
                                         ' namespace. A MEF body that declares a default namespace
                                         ' falls through to the all-blank branch.
                                         objItem.PrescriptionId = _
-                                            CType(myXml.SelectSingleNode("//esitoAnalitico" & _
-                                            "//codiceRicetta", manager).InnerText,  _
-                                            System.String)
+                                            myXml.SelectSingleNode("//esitoAnalitico" & _
+                                            "//codiceRicetta", manager).InnerText
                                     Else
                                         objItem.PrescriptionId = ""
                                     End If
@@ -183,9 +176,8 @@ Namespace MedirLibraryInterfaces
                                     ' Mappiamo l'unico campo plausibile
                                     If myXml.SelectSingleNode("//esitoAnalitico//dataAccoglienza", manager) IsNot Nothing Then
                                         objItem.DataCreazione = _
-                                            CType(myXml.SelectSingleNode("//esitoAnalitico" & _
-                                            "//dataAccoglienza", manager).InnerText,  _
-                                            System.String)
+                                            myXml.SelectSingleNode("//esitoAnalitico" & _
+                                            "//dataAccoglienza", manager).InnerText
                                     Else
                                         objItem.DataCreazione = ""
                                     End If

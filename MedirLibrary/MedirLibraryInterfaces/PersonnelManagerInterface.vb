@@ -38,8 +38,7 @@ Namespace MedirLibraryInterfaces
                         riq.signedOwnResponsibilityDocument = documento
                         Dim ris = server.SaveOwnResponsibilityOperator(riq)
                         If ris IsNot Nothing Then
-                            Dim testRisultato = ris.OwnResponsibilityOperatorResult.ToString
-                            Return testRisultato
+                            Return ris.OwnResponsibilityOperatorResult.ToString
                         Else
                             Return Nothing
                         End If

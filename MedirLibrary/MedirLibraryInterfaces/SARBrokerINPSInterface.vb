@@ -53,10 +53,10 @@ Friend Module SARBrokerINPSInterface
         ' Declares three elements, indexes 0 to 2. Only 0 and 1 are filled, so index 2 stays
         ' Nothing.
         Dim result(2) As String
-        Dim danno As String
+        Dim erroriRicevuta As String
         ' Tracks the last stage reached, so the error message names where the failure happened.
         Dim step_ As String = "INIT"
-        danno = ""
+        erroriRicevuta = ""
 
         Try
 
@@ -140,15 +140,15 @@ Friend Module SARBrokerINPSInterface
                         ' The error list takes precedence. The OK receipt is read only when
                         ' ricevutaNonOk is Nothing.
                         If Not response.ricevutaNonOk Is Nothing Then
-                            result(0) = "KO" : danno = ""
+                            result(0) = "KO" : erroriRicevuta = ""
                             For iError As Integer = 0 To response.ricevutaNonOk.Count - 1
-                                If danno <> "" Then danno &= "; "
+                                If erroriRicevuta <> "" Then erroriRicevuta &= "; "
                                 ' Each error becomes "tipo - descrizione - sezione", and errors
                                 ' are joined by "; ". For example: "E1 - bad date - malattia; E2 -
                                 ' missing - lavoratore".
-                                danno &= response.ricevutaNonOk(iError).tipoErrore & " - " & response.ricevutaNonOk(iError).descrizione & " - " & response.ricevutaNonOk(iError).sezioneErrata
+                                erroriRicevuta &= response.ricevutaNonOk(iError).tipoErrore & " - " & response.ricevutaNonOk(iError).descrizione & " - " & response.ricevutaNonOk(iError).sezioneErrata
                             Next
-                            result(1) = "Ricevuta NON OK (" & danno & ")"
+                            result(1) = "Ricevuta NON OK (" & erroriRicevuta & ")"
 
                         ElseIf response.ricevutaOkInvioMalattia.idCertificato <> "" Then
                             ' Callers tell success from failure by element 0 not being "KO".
@@ -212,9 +212,9 @@ Friend Module SARBrokerINPSInterface
         End If
 
         Dim result(2) As String
-        Dim danno As String
+        Dim erroriRicevuta As String
         Dim step_ As String = "INIT"
-        danno = ""
+        erroriRicevuta = ""
 
         Try
 
@@ -243,12 +243,12 @@ Friend Module SARBrokerINPSInterface
                         ' The error list takes precedence. The OK receipt is read only when
                         ' ricevutaNonOk is Nothing.
                         If Not response.ricevutaNonOk Is Nothing Then
-                            result(0) = "KO" : danno = ""
+                            result(0) = "KO" : erroriRicevuta = ""
                             For iError As Integer = 0 To response.ricevutaNonOk.Count - 1
-                                If danno <> "" Then danno &= "; "
-                                danno &= response.ricevutaNonOk(iError).tipoErrore & " - " & response.ricevutaNonOk(iError).descrizione & " - " & response.ricevutaNonOk(iError).sezioneErrata
+                                If erroriRicevuta <> "" Then erroriRicevuta &= "; "
+                                erroriRicevuta &= response.ricevutaNonOk(iError).tipoErrore & " - " & response.ricevutaNonOk(iError).descrizione & " - " & response.ricevutaNonOk(iError).sezioneErrata
                             Next
-                            result(1) = "Ricevuta NON OK (" & danno & ")"
+                            result(1) = "Ricevuta NON OK (" & erroriRicevuta & ")"
 
                         ElseIf response.ricevutaOkAnnullamentoMalattia.idAnnullamento <> "" Then
                             result(0) = response.ricevutaOkAnnullamentoMalattia.dataRicezione
