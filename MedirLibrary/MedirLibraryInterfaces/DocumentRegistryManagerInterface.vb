@@ -95,13 +95,13 @@ Friend Module DocumentRegistryManagerInterface
         'ritorna una collection di idDocumento
 
 
-        Dim i As New Collection
+        Dim documenti As New Collection
 
         'Controllo se e' presente la connettivita'
         If Not UtilityNetwork.PingServer(sicurezza.nomeServer) Then
             errors.SetErrors("Si è verificato un errore in RecuperaDocumenti: Server non raggiungibile")
 
-            Return i
+            Return documenti
         End If
 
         Try
@@ -285,7 +285,7 @@ Friend Module DocumentRegistryManagerInterface
                                     ' Collection keys compare case-insensitively. A second
                                     ' document with the same prescriptionId makes Add throw, which
                                     ' is logged, and the items already added are kept.
-                                    i.Add(item, item.prescriptionId)
+                                    documenti.Add(item, item.prescriptionId)
                                 End If
                             Next
                         End With
@@ -311,7 +311,7 @@ Friend Module DocumentRegistryManagerInterface
             errors.SetErrors("Si è verificato un errore in RecuperaDocumenti (Init): " & ex.Message)
         End Try
 
-        Return i
+        Return documenti
 
     End Function
 
@@ -323,11 +323,11 @@ Friend Module DocumentRegistryManagerInterface
     ''' </summary>
     Public Function RecuperaDocumentiPazientePresente(ByRef sicurezza As SosepeSecurity, ByRef errors As ErrorsManager, ByVal codiceFiscaleMedico As String, ByVal oidMedico As String, ByVal codiceFiscalePaziente As String, ByVal oidPaziente As String, ByVal tipoDocumento As String, ByVal statoDocumento As String, ByVal dataInizio As String, ByVal dataFine As String, ByVal maxResult As String, ByVal servicesConfiguration As System.Configuration.Configuration) As Collection
 
-        Dim i As New Collection
+        Dim documenti As New Collection
         'Controllo se e' presente la connettivita'
         If Not UtilityNetwork.PingServer(sicurezza.nomeServer) Then
             errors.SetErrors("Si è verificato un errore in RecuperaDocumenti: Server non raggiungibile")
-            Return i
+            Return documenti
         End If
 
         Dim ext As New X509Certificate2Extension
@@ -505,7 +505,7 @@ Friend Module DocumentRegistryManagerInterface
                                                     Next
                                                 End If
                                             End If
-                                            i.Add(item, item.prescriptionId)
+                                            documenti.Add(item, item.prescriptionId)
                                         End If
                                     Next
                                 End With
@@ -547,7 +547,7 @@ Friend Module DocumentRegistryManagerInterface
 
         waitCnsForm.Dispose()
         PinSoSePe.Dispose()
-        Return i
+        Return documenti
 
     End Function
 
