@@ -361,7 +361,6 @@ Friend Module DocumentRegistryManagerInterface
                         ' any request is sent.
                         ext.SetPinForPrivateKey(cs, PinSoSePe.txt_PinBpx.Text)
 
-                        Dim clientCredentials As New System.ServiceModel.Description.ClientCredentials
                         documentRegistryManager.Credentials.ClientCertificate.Certificate = cs
 
                         Dim tokenParameters As New System.ServiceModel.Security.Tokens.IssuedSecurityTokenParameters
